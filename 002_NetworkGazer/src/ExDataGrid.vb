@@ -1,0 +1,7 @@
+''' <summary>
+''' A DataGrid subclass that adds no members of its own.
+''' </summary>
+Public Class ExDataGrid
+    Inherits System.Windows.Forms.DataGrid
+
+End Class
