@@ -201,12 +201,14 @@ Public Class Question
 		If res Then
 			Me.Show()
 		Else
+			' A path taken without asking is kept past Closing.
+			xPushed = (msiPath = "")
 			Me.Close()
 		End If
 	End Sub
 
 	Private Sub Question_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-		' Unless a list item was picked, msiPath becomes "None".
+		' Unless a list item was picked or a path was taken without asking, msiPath becomes "None".
 		If (xPushed) Then
 			msiPath = "None"
 		End If

@@ -1,6 +1,5 @@
 Imports System.Management
 Imports System.Web
-Imports System.String
 ''' <summary>
 ''' Collects report sections from a Windows computer through WMI. Set the section flags and
 ''' connection properties, call RunEven or RunOdd, then read iReturnRpt once iprocessed is True.
