@@ -51,7 +51,7 @@ Public Class MainWindow
         scan.iContaining = txtContaining.Text
         scan.strU = txtUser.Text
         scan.strP = txtPassword.Text
-        scan.UsedLocalAcct = (Trim(txtUser.Text) = "")
+        scan.UsedLocalAcct = UsedLocalAcct
         ' iMin, iMax and iAddSec are read when the wait window loads.
         wait.StatusBarText = "Scanning the network... "
         wait.iMin = 0
@@ -88,6 +88,15 @@ Public Class MainWindow
     End Sub
 
     ''' <summary>
+    ''' With no user name given, WMI connects with the local account.
+    ''' </summary>
+    Private ReadOnly Property UsedLocalAcct() As Boolean
+        Get
+            UsedLocalAcct = (Trim(txtUser.Text) = "")
+        End Get
+    End Property
+
+    ''' <summary>
     ''' The grid's selected row, or Nothing with a hint in the status bar.
     ''' </summary>
     Private Function SelectedRow() As DataRow
@@ -113,7 +122,7 @@ Public Class MainWindow
         rptFrm.msiStrComputer = row("IP Address")
         rptFrm.msiStrU = txtUser.Text
         rptFrm.msiStrP = txtPassword.Text
-        rptFrm.msiUsedLocalAcct = (Trim(txtUser.Text) = "")
+        rptFrm.msiUsedLocalAcct = UsedLocalAcct
         rptFrm.ShowDialog()
         rptFrm.Dispose()
     End Sub
@@ -128,7 +137,7 @@ Public Class MainWindow
         rptFrm.TotalRows = ScanTable.Rows.Count
         rptFrm.msiStrU = txtUser.Text
         rptFrm.msiStrP = txtPassword.Text
-        rptFrm.msiUsedLocalAcct = (Trim(txtUser.Text) = "")
+        rptFrm.msiUsedLocalAcct = UsedLocalAcct
         rptFrm.ShowDialog()
         rptFrm.Dispose()
     End Sub
@@ -140,7 +149,7 @@ Public Class MainWindow
         profile.iCompID = row("IP Address")
         profile.iUserID = txtUser.Text
         profile.iPwdID = txtPassword.Text
-        profile.UsedLocalAcct = (Trim(txtUser.Text) = "")
+        profile.UsedLocalAcct = UsedLocalAcct
         profile.iChoosen = "history"
         profile.ShowDialog()
         StatusBar1.Text = "User profile: " & profile.iPath
