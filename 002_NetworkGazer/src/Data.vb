@@ -134,10 +134,12 @@ Public Class Data
             (System.Text.Encoding.GetEncoding(932).GetBytes _
                 (Replace(Replace(TextBox1.Text, vbTab, Space(10)), "·", " ")))
         streamToPrint = New System.IO.StreamReader(ms)
+        Dim OldController As PrintController = ThePrintDocument.PrintController
         PrintPreviewDialog1.Document = ThePrintDocument
         PrintPreviewDialog1.WindowState = FormWindowState.Maximized
         PrintPreviewDialog1.FormBorderStyle = FormBorderStyle.Fixed3D
         PrintPreviewDialog1.ShowDialog()
+        ThePrintDocument.PrintController = OldController
     End Sub
 
     Private Sub SaveFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click

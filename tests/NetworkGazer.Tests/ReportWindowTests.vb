@@ -23,10 +23,13 @@ Public Class ReportWindowTests
                                                            count = 0
                                                        End If
                                                    End Sub
+        Dim controller As PrintController = frm.ThePrintDocument.PrintController
         For run As Integer = 1 To 2
             WhenShown(Of PrintPreviewDialog)(Sub(d) d.Close())
             frm.MenuItem5.PerformClick()
         Next
+        ' The preview hands the document back with the controller that Print uses.
+        Assert.Same(controller, frm.ThePrintDocument.PrintController)
         Assert.Equal(2, pages.Count)
         Assert.True(pages(0) > 1)
         Assert.Equal(pages(0), pages(1))
