@@ -83,8 +83,9 @@ Public Class RunProgressThread
     Private Function RunLookup(ByVal id As Integer) As Object
         ' As ProgressBarE.Timer1_Tick does for its bar: iBeginning(id) is the end time, so the
         ' DateDiff plus iTime(id) gives the elapsed seconds, kept only while inside the range.
-        If ((DateDiff(DateInterval.Second, msiBeginning(id), Now) + msiTime(id) > 0) And (DateDiff(DateInterval.Second, msiBeginning(id), Now) + msiTime(id) < msiTime(id) + 1)) Then
-            msiProgressBarValue(id) = DateDiff(DateInterval.Second, msiBeginning(id), Now) + msiTime(id)
+        Dim elapsed As Long = DateDiff(DateInterval.Second, msiBeginning(id), Now) + msiTime(id)
+        If (elapsed > 0 And elapsed < msiTime(id) + 1) Then
+            msiProgressBarValue(id) = elapsed
             msiRunTimerCount(id) = msiProgressBarValue(id)
         End If
     End Function
