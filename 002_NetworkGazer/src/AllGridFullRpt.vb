@@ -144,9 +144,7 @@ Public Class AllGridFullRpt
                         Timer1.Enabled = False
                         Button3.Enabled = False
                         rptFrm.ShowDialog()
-                        If rptFrm.DialogResult = DialogResult.OK Then
-                            rptFrm.Dispose()
-                        End If
+                        rptFrm.Dispose()
                         StatusBar1.Text = ""
                         Me.Cursor = Cursors.Arrow
                         Button1.Enabled = True

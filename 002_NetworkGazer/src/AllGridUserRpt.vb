@@ -336,16 +336,16 @@ Public Class AllGridUserRpt
             ' Main Loop for Validation Processing
             '/////////////////////////////////////////////////////////
 
-            If Not IsNothing(UserListGrid.Rows(CInt(r))("IP Address")) Then
+            If Not IsDBNull(UserListGrid.Rows(CInt(r))("IP Address")) Then
                 If isIP(CStr(UserListGrid.Rows(CInt(r))("IP Address"))) Then
 
                     ' msiStrComputer must be set before any section runs, because every section
                     ' connects to this value.
                     msiStrComputer = CStr(UserListGrid.Rows(CInt(r))("IP Address"))
-                    msiStrComputerID = CStr(UserListGrid.Rows(CInt(r))("Computer ID"))
-                    msiStrUserID = CStr(UserListGrid.Rows(CInt(r))("User ID"))
+                    msiStrComputerID = UserListGrid.Rows(CInt(r))("Computer ID").ToString
+                    msiStrUserID = UserListGrid.Rows(CInt(r))("User ID").ToString
                     msiStrIPAddress = CStr(UserListGrid.Rows(CInt(r))("IP Address"))
-                    msiStrMacAddress = CStr(UserListGrid.Rows(CInt(r))("Mac Address"))
+                    msiStrMacAddress = UserListGrid.Rows(CInt(r))("Mac Address").ToString
 
                     ' msiReturnRpt is never cleared in this class, so a second run on the same
                     ' instance appends to the earlier report.
@@ -669,11 +669,9 @@ Public Class AllGridUserRpt
         objDictionary_ControlFlags.Add("SE_SELF_RELATIVE", &H8000)
 
         objDictionary_AccessMask = CreateObject("Scripting.Dictionary")
-        ' Each matching key below overwrites shareMask, so the last match in this insertion order
-        ' sets the Permissions summary. Scripting.Dictionary enumerates keys in the order they
-        ' were added. A mask of &H23 (list, add file, traverse) ends at 2, not 3, because
-        ' FILE_TRAVERSE is added after FILE_ADD_FILE. Reordering these Add calls changes the
-        ' summary.
+        ' Each matching key below raises shareMask to its level, so the widest right sets the
+        ' Permissions summary: a mask of &H23 (list, add file, traverse) ends at 3. FILE_TRAVERSE,
+        ' added after FILE_ADD_FILE, does not lower it.
         objDictionary_AccessMask.Add("FILE_LIST_DIRECTORY", &H1)
         objDictionary_AccessMask.Add("FILE_ADD_FILE", &H2)
         objDictionary_AccessMask.Add("FILE_ADD_SUBDIRECTORY", &H4)
@@ -816,7 +814,7 @@ Public Class AllGridUserRpt
                         If sVal = "FILE_LIST_DIRECTORY" Then
                             shareMask = 1
                         End If
-                        If sVal = "FILE_TRAVERSE" Then
+                        If sVal = "FILE_TRAVERSE" And shareMask < 2 Then
                             shareMask = 2
                         End If
                         If sVal = "FILE_ADD_FILE" Then
@@ -1349,12 +1347,12 @@ Public Class AllGridUserRpt
             End If
 
             If Trim(sResult) <> "" Then
-                ' InStr compares without regard to case against all titles listed so far. A name
-                ' already contained in an earlier listed name is skipped, so "Foo" after "Foo
-                ' Tools" is not listed.
-                If InStr(sTitle, sResult, CompareMethod.Text) <= 0 Then
+                ' InStr compares without regard to case against all titles listed so far, each
+                ' between line feeds, so only a name already listed is skipped; "Foo" after "Foo
+                ' Tools" is listed.
+                If InStr(sTitle, vbLf & Trim(sResult) & vbLf, CompareMethod.Text) <= 0 Then
 
-                    sTitle &= Trim(sResult)
+                    sTitle &= vbLf & Trim(sResult) & vbLf
 
 
                     ' sNames is only reset when a DisplayName value is found. That is also the

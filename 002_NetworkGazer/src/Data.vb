@@ -41,7 +41,7 @@ Public Class Data
         ms = New System.IO.MemoryStream _
             (System.Text.Encoding.GetEncoding(932).GetBytes _
                 (Replace(Replace(TextBox1.Text, vbTab, Space(10)), "·", " ")))
-        streamToPrint = New System.IO.StreamReader(ms)
+        streamToPrint = New System.IO.StreamReader(ms, System.Text.Encoding.GetEncoding(932))
         printDialog1.Document = ThePrintDocument
         If printDialog1.ShowDialog() = DialogResult.OK Then
             ThePrintDocument.Print()
@@ -65,7 +65,7 @@ Public Class Data
             ms = New System.IO.MemoryStream _
                 (System.Text.Encoding.GetEncoding(932).GetBytes _
                     (Replace(Replace(TextBox1.Text, vbTab, Space(10)), "·", " ")))
-            streamToPrint = New System.IO.StreamReader(ms)
+            streamToPrint = New System.IO.StreamReader(ms, System.Text.Encoding.GetEncoding(932))
         End If
 
         Dim linesPerPage As Single = 0
@@ -133,7 +133,7 @@ Public Class Data
         ms = New System.IO.MemoryStream _
             (System.Text.Encoding.GetEncoding(932).GetBytes _
                 (Replace(Replace(TextBox1.Text, vbTab, Space(10)), "·", " ")))
-        streamToPrint = New System.IO.StreamReader(ms)
+        streamToPrint = New System.IO.StreamReader(ms, System.Text.Encoding.GetEncoding(932))
         Dim OldController As PrintController = ThePrintDocument.PrintController
         PrintPreviewDialog1.Document = ThePrintDocument
         PrintPreviewDialog1.WindowState = FormWindowState.Maximized
@@ -160,6 +160,7 @@ Public Class Data
                 swFile.Close()
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Save Error...", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
         End Try
     End Sub
 

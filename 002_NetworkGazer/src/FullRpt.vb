@@ -114,9 +114,7 @@ Partial Public Class FullRpt
                             Timer1.Enabled = False
                             tempTxtScreen.ShowDialog()
 
-                            If tempTxtScreen.DialogResult = DialogResult.OK Then
-                                tempTxtScreen.Dispose()
-                            End If
+                            tempTxtScreen.Dispose()
 
                             Me.Cursor = Cursors.Arrow
                             Me.Button1.Enabled = True

@@ -75,12 +75,9 @@ Public Class MainWindow
         ScanTable.Columns.Add("User ID")
         ScanTable.Columns.Add("IP Address")
         ScanTable.Columns.Add("Mac Address")
-        ' Entries start at index 1. iTotalCount runs two past the last one after a net view list,
-        ' and is 1 when only this computer was recorded, so unfilled indexes are passed over.
+        ' Entries run from index 1 to iTotalCount.
         For i = 1 To CInt(scan.iTotalCount)
-            If scan.iComputerId(i) <> "" Then
-                ScanTable.Rows.Add(scan.iComputerId(i), scan.iuserid(i), scan.iIPaddress(i), scan.iMACaddress(i))
-            End If
+            ScanTable.Rows.Add(scan.iComputerId(i), scan.iuserid(i), scan.iIPaddress(i), scan.iMACaddress(i))
         Next
         ExDataGrid1.DataSource = ScanTable
         StatusBar1.Text = ScanTable.Rows.Count & " computer(s) found."

@@ -427,11 +427,11 @@ Public Class Rpt
          End If
 
          If StrComp(Trim(vValue1), "") <> 0 Then
-            ' A name is skipped if it occurs, ignoring case, anywhere in tempName, which holds
-            ' earlier names joined without separators. After "Tool Suite", a later "Tool" is not
-            ' listed, so which one appears depends on subkey order.
-            If (InStr(tempName, vValue1, CompareMethod.Text) <= 0) Then
-               tempName = tempName & Trim(vValue1)
+            ' A name is skipped if it equals, ignoring case, an earlier name in tempName, which
+            ' holds each earlier name between line feeds. After "Tool Suite", a later "Tool" is
+            ' still listed.
+            If (InStr(tempName, vbLf & Trim(vValue1) & vbLf, CompareMethod.Text) <= 0) Then
+               tempName = tempName & vbLf & Trim(vValue1) & vbLf
                ' The Do ... Loop Until 1 = 1 body runs exactly once.
                Do
                   vValue = vValue & ProductCount & ".  "
@@ -667,7 +667,7 @@ Public Class Rpt
       Else
          objWMIService2 = objLocator.ConnectServer(msiStrComputer, "root\cimv2")
       End If
-      SD = objWMIService2.Get("Win32_LogicalFileSecuritySetting.Path='" & strFolder & "'")
+      SD = objWMIService2.Get("Win32_LogicalFileSecuritySetting.Path='" & Replace(Replace(strFolder, "\", "\\"), "'", "\'") & "'")
       msg = msg & vbCrLf & "     File Security Settings     "
       msg = msg & vbCrLf & "================================="
       msg = msg & vbCrLf & "Caption:          " & SD.Caption
@@ -731,15 +731,14 @@ Public Class Rpt
                         msg = msg & vbCrLf & Space(22) & NameReverseLookup(k)
                      End If
                   End If
-                  ' Bar4Column ends up holding the value of the last matching key in DACLpart's
-                  ' insertion order, not the widest right. Example: mask 34 (FILE_ADD_FILE 2 +
-                  ' FILE_TRAVERSE 32) sets 3 and then 2, so the summary reads READ & EXECUTE.
-                  ' Reordering the Add calls above changes these summaries.
+                  ' Bar4Column ends up holding the widest right: FILE_TRAVERSE, enumerated after
+                  ' FILE_ADD_FILE, does not lower it. Example: mask 34 (FILE_ADD_FILE 2 +
+                  ' FILE_TRAVERSE 32) sets 3, so the summary reads READ & EXECUTE with WRITE.
                   If k = "FILE_LIST_DIRECTORY" Then
                      Bar4Column = 1
                   End If
 
-                  If k = "FILE_TRAVERSE" Then
+                  If k = "FILE_TRAVERSE" And Bar4Column < 2 Then
                      Bar4Column = 2
                   End If
 

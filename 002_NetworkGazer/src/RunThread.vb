@@ -369,9 +369,6 @@ Public Class RunThread
                         msiComputerId(1) = Trim(pabx.strInfo)
                         msiuserid(1) = Trim(pabx.User)
 
-                        FileClose(Fn)
-                        File.Delete(strWorkingDir & "\Temp\" & theFileName)
-
                         msiTotalCount = 1
 
 
@@ -379,6 +376,8 @@ Public Class RunThread
                         thread2.Sleep(3000)
 
                     End If
+                    FileClose(Fn)
+                    File.Delete(strWorkingDir & "\Temp\" & theFileName)
 
                     MessageBox.Show("Your network configuration does not seem to be setup for this type of scan using Microsoft's internal components.  Use can choose to lookup a computer with the individual lookup or by using the Manual scanner by clicking the ‘Manual IP Range Scan’ on the file menu.  We provide multiple ways to access your network's data since there is numerous possibilities in setting up a network.  Each way can provide a different layer of efficiency for example if your know the range of IP numbers you would like to scan the ‘Manual IP Range Scan’ can be the fastest.", "Network Configuration...Only finding this computer on network.", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     msiprocessed = False
@@ -527,9 +526,9 @@ Public Class RunThread
                                     End If
                                 End If
                                 ' theStartCounter starts at 1, so index 0 is never filled. After
-                                ' three hosts, theStartCounter is 4 and iTotalCount is 5.
+                                ' three hosts, theStartCounter is 4 and iTotalCount is 3.
                                 theStartCounter = theStartCounter + 1
-                                msiTotalCount = theStartCounter + 1
+                                msiTotalCount = theStartCounter - 1
                             End If
                         End If
                         FileClose(isp)

@@ -8,8 +8,9 @@ Public Class ReportTests
         "[Win32_LogicalDisk]" & vbLf & "Caption=E:" & vbLf & _
         "[Win32_Product]" & vbLf & "Name=Ledger" & vbLf & "Version=2.1" & vbLf & _
         "[HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\A]" & vbLf & "DisplayName=Tool Suite" & vbLf & "DisplayVersion=3.0" & vbLf & _
-        "[HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\B]" & vbLf & "DisplayName=tool" & vbLf & _
-        "[HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\C]" & vbLf & "DisplayName=Editor" & vbLf & _
+        "[HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\B]" & vbLf & "DisplayName=Editor" & vbLf & _
+        "[HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\C]" & vbLf & "DisplayName=tool" & vbLf & _
+        "[HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\D]" & vbLf & "DisplayName=tool suite" & vbLf & _
         "[Win32_UserAccount]" & vbLf & "Caption=PC9\clerk" & vbLf & "Name=clerk" & vbLf & _
         "[Win32_UserAccount]" & vbLf & "Caption=NT AUTHORITY\SYSTEM" & vbLf & "Name=SYSTEM" & vbLf & _
         "[Win32_NetworkAdapterConfiguration]" & vbLf & "IPEnabled=True" & vbLf & "IPAddress[]=127.0.0.9" & vbLf & "IPAddress[]=127.0.0.10" & vbLf & _
@@ -18,6 +19,10 @@ Public Class ReportTests
         "[Win32_Share]" & vbLf & "Name=Data's" & vbLf & "Path=C:\Data" & vbLf & _
         "[Win32_LogicalFileSecuritySetting]" & vbLf & "Path=C:\Data" & vbLf & "ControlFlags=4" & vbLf & _
         "Owner=Administrators,BUILTIN,S-1-5-32-544" & vbLf & "DACL[]=Users,BUILTIN,S-1-5-32-545,0,34,16" & vbLf
+
+    ''' <summary>The summary of the DACL entry above: list, add file and traverse.</summary>
+    Private Shared ReadOnly ReadExecuteWrite As String = "Permissions........READ & EXECUTE" & vbCrLf & Space(22) & "LIST FOLDER CONTENTS" & vbCrLf & _
+        Space(22) & "READ" & vbCrLf & Space(22) & "WRITE"
 
     Private Shared Function Rpt() As Rpt
         UseWmi("127.0.0.9", Computer)
@@ -56,19 +61,27 @@ Public Class ReportTests
         Next
         grid.Rows.Add("PC9", "clerk", "127.0.0.9", "00-09")
         grid.Rows.Add("PC8", "Host Unreachable.", "", "")
-        grid.Rows.Add("PC7", "boss", "127.0.0.8", "00-07")
+        ' Cells left empty hold DBNull.
+        grid.Rows.Add("PC6")
+        grid.Rows.Add("PC7", "boss", "127.0.0.8")
         Dim frm As New AllGridFullRpt
         frm.UserListGrid = grid
         frm.TotalRows = grid.Rows.Count
         frm.msiUsedLocalAcct = True
         frm.cbProcessor.Checked = True
+        frm.cbProducts.Checked = True
+        frm.cbShares.Checked = True
         frm.Show()
         Dim text As String = ReportShown(AddressOf frm.Button1.PerformClick)
         frm.Dispose()
         Assert.Contains("Computer Id: PC9", text)
         Assert.Contains("Name =                  Pentium 4", text)
+        Assert.Contains("2.  Editor" & vbCrLf & "3.  tool" & vbCrLf, text)
+        Assert.Contains(ReadExecuteWrite, text)
         Assert.DoesNotContain("PC8", text)
+        Assert.DoesNotContain("PC6", text)
         Assert.Contains("Computer Id: PC7", text)
+        Assert.Contains("IP Address: 127.0.0.8" & vbTab & vbTab & "MAC Address: " & vbCrLf, text)
         Assert.Contains("Name =                  Athlon", text)
     End Sub
 
@@ -80,13 +93,13 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub OtherProductsSkipANameContainedInAnEarlierOne()
+    Public Sub OtherProductsSkipOnlyANameListedBefore()
         Dim r As Rpt = Rpt()
         r.iInstalledProducts = True
         r.RunEven()
         Assert.True(r.iprocessed)
-        Assert.Contains("1.  Tool Suite   Version: 3.0" & vbCrLf & "2.  Editor" & vbCrLf, r.iReturnRpt)
-        Assert.DoesNotContain("tool" & vbCrLf, r.iReturnRpt)
+        Assert.Contains("1.  Tool Suite   Version: 3.0" & vbCrLf & "2.  Editor" & vbCrLf & "3.  tool" & vbCrLf, r.iReturnRpt)
+        Assert.DoesNotContain("tool suite", r.iReturnRpt)
     End Sub
 
     <Fact>
@@ -97,11 +110,11 @@ Public Class ReportTests
     End Sub
 
     <Fact>
-    Public Sub DaclPermissionsFollowTheLastMatchingRight()
+    Public Sub DaclPermissionsShowTheWidestRight()
         Dim r As Rpt = Rpt()
         r.iShares = True
         r.RunEven()
-        Assert.Contains("Permissions........READ & EXECUTE" & vbCrLf & Space(22) & "LIST FOLDER CONTENTS" & vbCrLf & Space(22) & "READ" & vbCrLf & Space(3) & "Inheritance........YES INHERITED", r.iReturnRpt)
+        Assert.Contains(ReadExecuteWrite & vbCrLf & Space(3) & "Inheritance........YES INHERITED", r.iReturnRpt)
     End Sub
 
     <Fact>
