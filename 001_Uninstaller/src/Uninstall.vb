@@ -13,8 +13,8 @@ Module Uninstall
         i = MessageBox.Show("Are you sure you want to uninstall NetworkGazer.  Press 'OK' to uninstall or press 'No' to cancel. " & vbCrLf & vbCrLf & _
         "Do you wish to uninstall?", "Uninstall NetworkGazer...", MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button2)
 
-        ' 7 is DialogResult.No. Button2 makes No the default, so pressing Enter cancels.
-        If i = 7 Then
+        ' Button2 makes No the default, so pressing Enter cancels.
+        If i = DialogResult.No Then
             Exit Sub
         End If
 
@@ -27,7 +27,7 @@ Module Uninstall
             Dim pi As Process
             For Each pi In p
 
-                If CStr(pi.ProcessName) = "NetworkGazer" Then
+                If pi.ProcessName = "NetworkGazer" Then
                     pi.Kill()
                 End If
             Next
