@@ -204,8 +204,7 @@ Public Class RunThread
         'Start command
         objProcess.Start()
 
-        Dim thisThread As Thread = Thread.CurrentThread
-        thisThread.Sleep(1000)
+        Thread.Sleep(1000)
 
         'Read the end of the stream
         iLostPackets = 0
@@ -257,12 +256,11 @@ Public Class RunThread
         On Error Resume Next
 
         Dim strResponse As String
-        Dim isp As Integer
         Dim Fn As Integer
+        Dim NbtFn As Integer
         Dim strResult As String
         Dim strFile As String
         Dim strWorkingDir As String
-        Dim strWorkingDir2 As String
         Dim theFileName As String
         Dim theNbtFileName As String
         Dim theStartCounter As Long
@@ -271,10 +269,7 @@ Public Class RunThread
 
         msiTotalCount = 0
 
-        Dim FolderPath As String = System.Runtime.InteropServices.RuntimeEnvironment.GetRuntimeDirectory()
 
-
-        Dim eRes As String
         Dim objProcess As Process
         Dim objNbtProcess As Process
         Dim strUserResponse As String
@@ -323,26 +318,24 @@ Public Class RunThread
         ' The net view output is redirected into a file by cmd. The wait and the pause after it
         ' come before the file is opened for reading.
         objProcess.WaitForExit()
-        eRes = objProcess.ExitCode
         objProcess.Close()
         objProcess.Dispose()
-        Dim thread1 As Thread = Thread.CurrentThread
-        thread1.Sleep(1000)
+        Thread.Sleep(1000)
 
-        Dim pabx As ImportLayout				' Populate the "pabx" variable with data
+        Dim entry As ImportLayout
 
         ' Each record ends with a CRLF.
-        pabx.Controlleft = vbCrLf
+        entry.Controlleft = vbCrLf
         Dim Line As String
 
         Fn = FreeFile()
         FileOpen(Fn, strWorkingDir & "\Temp\" & theFileName, OpenMode.Input)
         theStartCounter = 1
         Do While (Not EOF(Fn))
-            pabx.IPAddress = ""
-            pabx.MacAddress = ""
-            pabx.strInfo = ""
-            pabx.User = ""
+            entry.IPAddress = ""
+            entry.MacAddress = ""
+            entry.strInfo = ""
+            entry.User = ""
             Input(Fn, Line)
             ' A line is kept when it contains iContaining in any letter case, when the filter is
             ' blank, or when it is the "no entries" message; a blank filter therefore keeps every
@@ -359,21 +352,20 @@ Public Class RunThread
                         hst = Dns.GetHostName
                         ' The first address in the local host's address list is the one recorded.
                         strIPString = Dns.Resolve(hst).AddressList(0).ToString() ' strIP
-                        pabx.strInfo = Environment.GetEnvironmentVariable("computername")
+                        entry.strInfo = Environment.GetEnvironmentVariable("computername")
 
-                        pabx.IPAddress = strIPString
-                        pabx.MacAddress = getMc(strIPString)
-                        pabx.User = Environment.GetEnvironmentVariable("UserName")
-                        msiIPaddress(1) = Trim(pabx.IPAddress)
-                        msiMACaddress(1) = Trim(Replace(pabx.MacAddress, "MAC Address = ", ""))
-                        msiComputerId(1) = Trim(pabx.strInfo)
-                        msiuserid(1) = Trim(pabx.User)
+                        entry.IPAddress = strIPString
+                        entry.MacAddress = getMc(strIPString)
+                        entry.User = Environment.GetEnvironmentVariable("UserName")
+                        msiIPaddress(1) = Trim(entry.IPAddress)
+                        msiMACaddress(1) = Trim(Replace(entry.MacAddress, "MAC Address = ", ""))
+                        msiComputerId(1) = Trim(entry.strInfo)
+                        msiuserid(1) = Trim(entry.User)
 
                         msiTotalCount = 1
 
 
-                        Dim thread2 As Thread = Thread.CurrentThread
-                        thread2.Sleep(3000)
+                        Thread.Sleep(3000)
 
                     End If
                     FileClose(Fn)
@@ -390,10 +382,8 @@ Public Class RunThread
                         ' backslashes and keeps at most 21 characters, so "\\PC01" becomes "PC01".
                         ' The name is trimmed before each use.
                         Line = Mid(Line, 3, 21)
-                        pabx.strInfo = Line
+                        entry.strInfo = Line
                         iFoundContaining = Line
-
-                        strWorkingDir2 = systemDir & "\SYSTEM32"
 
 
                         'Create the process with command arguments
@@ -425,28 +415,26 @@ Public Class RunThread
                         ' exit.
                         File.WriteAllText(strWorkingDir & "\Temp\" & theNbtFileName, objNbtProcess.StandardOutput.ReadToEnd(), System.Text.Encoding.Default)
                         objNbtProcess.WaitForExit()
-                        eRes = objNbtProcess.ExitCode
                         objNbtProcess.Close()
                         objNbtProcess.Dispose()
 
-                        isp = FreeFile()
-                        Dim thread4 As Thread = Thread.CurrentThread
-                        thread4.Sleep(1000)
-                        FileOpen(isp, strWorkingDir & "\Temp\" & theNbtFileName, OpenMode.Input)
+                        NbtFn = FreeFile()
+                        Thread.Sleep(1000)
+                        FileOpen(NbtFn, strWorkingDir & "\Temp\" & theNbtFileName, OpenMode.Input)
                         strResult = ""
                         strUserResponse = ""
-                        pabx.User = strUserResponse
+                        entry.User = strUserResponse
                         If (File.Exists(strWorkingDir & "\Temp\" & theNbtFileName)) Then
 
 
-                            Do While (Not EOF(isp))
-                                Input(isp, x)
+                            Do While (Not EOF(NbtFn))
+                                Input(NbtFn, x)
                                 ' A nbtstat name-table row tagged <03> and holding no "$" is taken
                                 ' as the user; its first 15 characters are the name column. A
                                 ' later matching row overwrites an earlier one.
                                 If (InStr(x, "<03>") > 0) And (InStr(x, "$") = 0) Then
                                     strUserResponse = Mid(x, 1, 15)
-                                    pabx.User = strUserResponse
+                                    entry.User = strUserResponse
                                 End If
                                 If (InStr(x, "MAC Address") > 0) Then
 
@@ -484,8 +472,8 @@ Public Class RunThread
                                     ' The first 35 characters of the nbtstat MAC line are kept.
                                     ' The "MAC Address = " prefix is stripped only when the row is
                                     ' stored.
-                                    pabx.MacAddress = Trim(Mid(x, 1, 35))
-                                    pabx.IPAddress = Trim(Replace(s, "Address:", ""))
+                                    entry.MacAddress = Trim(Mid(x, 1, 35))
+                                    entry.IPAddress = Trim(Replace(s, "Address:", ""))
 
                                 End If
                             Loop
@@ -498,30 +486,30 @@ Public Class RunThread
                                     ReDim Preserve msiuserid(theStartCounter)
                                 End If
 
-                                If Not IsDBNull(pabx.IPAddress) Then
-                                    If Trim(pabx.IPAddress) <> "" Then
+                                If Not IsDBNull(entry.IPAddress) Then
+                                    If Trim(entry.IPAddress) <> "" Then
                                         ' A WMI lookup is tried only when nbtstat found no user or
                                         ' the user equals the computer name. Only a "Host
                                         ' Unreachable." ping result skips it; an empty ping result
                                         ' still goes on to WMI.
-                                        If Trim(pabx.User) = "" Or UCase(Trim(pabx.User)) = UCase(Trim(pabx.strInfo)) Then
+                                        If Trim(entry.User) = "" Or UCase(Trim(entry.User)) = UCase(Trim(entry.strInfo)) Then
 
-                                            pabx.User = chPing(pabx.strInfo, strWorkingDir)
-                                            If Trim(pabx.User) <> "Host Unreachable." And Trim(pabx.IPAddress) <> "" Then
-                                                pabx.User = CurrentLoginForMachine(pabx.IPAddress)
+                                            entry.User = chPing(entry.strInfo, strWorkingDir)
+                                            If Trim(entry.User) <> "Host Unreachable." And Trim(entry.IPAddress) <> "" Then
+                                                entry.User = CurrentLoginForMachine(entry.IPAddress)
                                             Else
-                                                pabx.User = "Unknown"
+                                                entry.User = "Unknown"
                                             End If
                                         End If
-                                        msiIPaddress(theStartCounter) = Trim(pabx.IPAddress)
-                                        msiMACaddress(theStartCounter) = Trim(Replace(pabx.MacAddress, "MAC Address = ", ""))
-                                        msiComputerId(theStartCounter) = Trim(pabx.strInfo)
-                                        msiuserid(theStartCounter) = Trim(pabx.User)
+                                        msiIPaddress(theStartCounter) = Trim(entry.IPAddress)
+                                        msiMACaddress(theStartCounter) = Trim(Replace(entry.MacAddress, "MAC Address = ", ""))
+                                        msiComputerId(theStartCounter) = Trim(entry.strInfo)
+                                        msiuserid(theStartCounter) = Trim(entry.User)
                                     Else
 
                                         msiIPaddress(theStartCounter) = ""
                                         msiMACaddress(theStartCounter) = ""
-                                        msiComputerId(theStartCounter) = Trim(pabx.strInfo)
+                                        msiComputerId(theStartCounter) = Trim(entry.strInfo)
                                         msiuserid(theStartCounter) = "Host Unreachable."
                                     End If
                                 End If
@@ -531,7 +519,7 @@ Public Class RunThread
                                 msiTotalCount = theStartCounter - 1
                             End If
                         End If
-                        FileClose(isp)
+                        FileClose(NbtFn)
                         File.Delete(strWorkingDir & "\Temp\" & theNbtFileName)
                     End If
                 End If
@@ -551,8 +539,7 @@ Public Class RunThread
             File.Delete(strFile)
         Next
 
-        Dim thread3 As Thread = Thread.CurrentThread
-        thread3.Sleep(3000)
+        Thread.Sleep(3000)
 
         msiprocessed = False
 
@@ -572,7 +559,7 @@ Public Class RunThread
     ''' </summary>
     Private Function HasWMI(ByRef machineName As String) As Boolean
         On Error Resume Next
-        Dim wmi_query, wmi_WMISetting As Object
+        Dim wmi_WMISetting As Object
         Dim trimmed_result As String = String.Empty
 
         ' The "\root\cimv2" section of this value is the root
@@ -597,7 +584,6 @@ Public Class RunThread
         Next
 
         wmi_searcher = Nothing
-        wmi_query = Nothing
         wmi_WMISetting = Nothing
         conn_opts = Nothing
         wmi_scope = Nothing
@@ -617,7 +603,6 @@ Public Class RunThread
     ''' </summary>
     Private Function CurrentLoginForMachine(ByRef machineName As String) As String
         On Error Resume Next
-        Dim wmi_query As Object
         If Not HasWMI(machineName) Then
             CurrentLoginForMachine = "Unknown"
             Exit Function
@@ -651,7 +636,6 @@ Public Class RunThread
         End If
 
         wmi_searcher = Nothing
-        wmi_query = Nothing
         wmi_ComputerSystem = Nothing
         conn_opts = Nothing
         wmi_scope = Nothing
