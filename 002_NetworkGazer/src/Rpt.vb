@@ -353,7 +353,6 @@ Public Class Rpt
    ''' </summary>
    Private Function getNonMsiProducts(ByVal strComputer As String, ByVal strUser As String, ByVal strPassword As String) As String
       On Error Resume Next
-      Dim vComputer, vUser, vPassword
       Dim retData As String = ""
       Dim data As String
       Dim tempName As String
@@ -375,15 +374,12 @@ Public Class Rpt
       Dim oSubKey
       Const HKLM = &H80000002
 
-      vComputer = strComputer
-      vPassword = strPassword
-      vUser = strUser
       retNames = ""
       objLocator = CreateObject("WbemScripting.SWbemLocator")
       If (msiUsedLocalAcct <> True) Then
-         objWMIService2 = objLocator.ConnectServer(vComputer, "root\default", vUser, vPassword)
+         objWMIService2 = objLocator.ConnectServer(strComputer, "root\default", strUser, strPassword)
       Else
-         objWMIService2 = objLocator.ConnectServer(vComputer, "root\default")
+         objWMIService2 = objLocator.ConnectServer(strComputer, "root\default")
 
          ' On this path impersonation is set on the service after connecting; the credential path
          ' sets none.
@@ -595,8 +591,8 @@ Public Class Rpt
       Dim objFile
       Dim objWMIService
       Dim Item_Key
-      Dim Bar4Column As Integer
-      Dim blnFullControl
+      Dim PermissionLevel As Integer
+      Dim blnFirstLine
       Dim k
       Dim Item
       Dim DACLpart
@@ -608,8 +604,6 @@ Public Class Rpt
       Dim objLocator
       Dim objWMIService2
       Dim msg As String
-      Dim ManagementScope
-      Dim ManagementObject
 
       objControlFlag = CreateObject("Scripting.Dictionary")
       objControlFlag.Add("SE_OWNER_DEFAULTED", 1)
@@ -687,17 +681,17 @@ Public Class Rpt
       msg = msg & vbCrLf & "Owner SIDString: " & objItemOwner.SIDString
       msg = msg & vbCrLf & "Owner Domain:    " & objItemOwner.Domain
 
-      blnFullControl = True
+      blnFirstLine = True
       ' Scripting.Dictionary enumerates keys in the order they were added, so flags print in that
       ' order. A flag matches when And gives a nonzero result. For ControlFlags 32772 (32768 + 4)
       ' this prints SE_DACL_PRESENT, then SE_SELF_RELATIVE.
       For Each k In objControlFlag.Keys
          If objControlFlag(k) And objItem.ControlFlags Then
-            ' Here blnFullControl only marks the first matching flag, which gets the label. Later
-            ' ones are indented 17 spaces to sit under it.
-            If blnFullControl = True Then
+            ' The first matching flag gets the label. Later ones are indented 17 spaces to sit
+            ' under it.
+            If blnFirstLine = True Then
                msg = msg & vbCrLf & "ControlFlags....." & k
-               blnFullControl = False
+               blnFirstLine = False
             Else
                msg = msg & vbCrLf & Space(17) & k
             End If
@@ -711,86 +705,86 @@ Public Class Rpt
          msg = msg & vbCrLf & "---------------------------------"
          Item_Key = 1
          For Each Item In objDACLItem
-            Bar4Column = 0
+            PermissionLevel = 0
             objTrustee = Item.Trustee
             msg = msg & vbCrLf & Item_Key & ". Trustee Name:      " & objTrustee.Name
             msg = msg & vbCrLf & Space(3) & "Trustee Domain:    " & objTrustee.Domain
             msg = msg & vbCrLf & Space(3) & "Trustee SIDString: " & objTrustee.SIDString
             ' AceTypes holds only 0, 1 and 2, so any other type prints nothing after the label.
             msg = msg & vbCrLf & Space(3) & "AceType:           " & AceTypes(Item.AceType)
-            blnFullControl = True
+            blnFirstLine = True
             ' The 3-space indent plus "File/FolderAccess.." is 22 characters wide, so continuation
             ' names use Space(22).
             For Each k In DACLpart.Keys
                If DACLpart(k) And Item.AccessMask Then
-                  If blnFullControl = True And Not k = "FULL CONTROL" Then
+                  If blnFirstLine = True And Not k = "FULL CONTROL" Then
                      msg = msg & vbCrLf & Space(3) & "File/FolderAccess.." & NameReverseLookup(k)
-                     blnFullControl = False
+                     blnFirstLine = False
                   Else
                      If k <> "FULL CONTROL" Then
                         msg = msg & vbCrLf & Space(22) & NameReverseLookup(k)
                      End If
                   End If
-                  ' Bar4Column ends up holding the widest right: FILE_TRAVERSE, enumerated after
+                  ' PermissionLevel ends up holding the widest right: FILE_TRAVERSE, enumerated after
                   ' FILE_ADD_FILE, does not lower it. Example: mask 34 (FILE_ADD_FILE 2 +
                   ' FILE_TRAVERSE 32) sets 3, so the summary reads READ & EXECUTE with WRITE.
                   If k = "FILE_LIST_DIRECTORY" Then
-                     Bar4Column = 1
+                     PermissionLevel = 1
                   End If
 
-                  If k = "FILE_TRAVERSE" And Bar4Column < 2 Then
-                     Bar4Column = 2
+                  If k = "FILE_TRAVERSE" And PermissionLevel < 2 Then
+                     PermissionLevel = 2
                   End If
 
                   If k = "FILE_ADD_FILE" Then
-                     Bar4Column = 3
+                     PermissionLevel = 3
                   End If
 
                   If k = "DELETE" Then
-                     Bar4Column = 4
+                     PermissionLevel = 4
                   End If
 
                   If k = "WRITE_DAC" Or k = "WRITE_OWNER" Then
-                     Bar4Column = 5
+                     PermissionLevel = 5
                   End If
                End If
             Next
-            ' Each block sets Bar4Column back to 0, so at most one Permissions summary prints per
+            ' Each block sets PermissionLevel back to 0, so at most one Permissions summary prints per
             ' ACE.
-            If Bar4Column > 0 Then
-               If Bar4Column = 1 Then
+            If PermissionLevel > 0 Then
+               If PermissionLevel = 1 Then
                   msg = msg & vbCrLf & Space(3) & "Permissions........READ"
-                  Bar4Column = 0
+                  PermissionLevel = 0
                End If
-               If Bar4Column = 2 Then
+               If PermissionLevel = 2 Then
 
                   msg = msg & vbCrLf & Space(3) & "Permissions........READ & EXECUTE"
                   msg = msg & vbCrLf & Space(22) & "LIST FOLDER CONTENTS"
                   msg = msg & vbCrLf & Space(22) & "READ"
-                  Bar4Column = 0
+                  PermissionLevel = 0
                End If
 
-               If Bar4Column = 3 Then
+               If PermissionLevel = 3 Then
 
                   msg = msg & vbCrLf & Space(3) & "Permissions........READ & EXECUTE"
                   msg = msg & vbCrLf & Space(22) & "LIST FOLDER CONTENTS"
                   msg = msg & vbCrLf & Space(22) & "READ"
                   msg = msg & vbCrLf & Space(22) & "WRITE"
-                  Bar4Column = 0
+                  PermissionLevel = 0
                End If
 
-               If Bar4Column = 4 Then
+               If PermissionLevel = 4 Then
 
                   msg = msg & vbCrLf & Space(3) & "Permissions........MODIFY"
                   msg = msg & vbCrLf & Space(22) & "READ & EXECUTE"
                   msg = msg & vbCrLf & Space(22) & "LIST FOLDER CONTENTS"
                   msg = msg & vbCrLf & Space(22) & "READ"
                   msg = msg & vbCrLf & Space(22) & "WRITE"
-                  Bar4Column = 0
+                  PermissionLevel = 0
                End If
 
 
-               If Bar4Column = 5 Then
+               If PermissionLevel = 5 Then
 
                   msg = msg & vbCrLf & Space(3) & "Permissions........FULL CONTROL"
                   msg = msg & vbCrLf & Space(22) & "MODIFY"
@@ -798,11 +792,11 @@ Public Class Rpt
                   msg = msg & vbCrLf & Space(22) & "LIST FOLDER CONTENTS"
                   msg = msg & vbCrLf & Space(22) & "READ"
                   msg = msg & vbCrLf & Space(22) & "WRITE"
-                  Bar4Column = 0
+                  PermissionLevel = 0
                End If
             End If
 
-            blnFullControl = True
+            blnFirstLine = True
             blnPrint = False
             ' Only INHERITED_ACE (16) decides the Inheritance line. AceFlags 19 (16 + 2 + 1)
             ' prints YES; AceFlags 3 prints NO.
@@ -839,23 +833,23 @@ Public Class Rpt
             msg = msg & vbCrLf & Space(3) & "Trustee Domain:    " & objTrustee.Domain
             msg = msg & vbCrLf & Space(3) & "Trustee SIDString: " & objTrustee.SIDString
             msg = msg & vbCrLf & Space(3) & "AceType:           " & AceTypes(Item.AceType)
-            blnFullControl = True
+            blnFirstLine = True
             For Each k In DACLpart.Keys
                If DACLpart(k) And Item.AccessMask Then
-                  If blnFullControl = True Then
+                  If blnFirstLine = True Then
                      msg = msg & vbCrLf & Space(3) & "AccessMask........." & k
-                     blnFullControl = False
+                     blnFirstLine = False
                   Else
                      msg = msg & vbCrLf & Space(22) & k
                   End If
                End If
             Next
-            blnFullControl = True
+            blnFirstLine = True
             For Each k In AceFlagPart.Keys
                If AceFlagPart(k) And Item.AceFlags Then
-                  If blnFullControl = True Then
+                  If blnFirstLine = True Then
                      msg = msg & vbCrLf & Space(3) & "AceFlags..........." & k
-                     blnFullControl = False
+                     blnFirstLine = False
                   Else
                      msg = msg & vbCrLf & Space(22) & k
                   End If
