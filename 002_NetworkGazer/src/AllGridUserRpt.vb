@@ -196,7 +196,6 @@ Public Class AllGridUserRpt
         'sText. Zero if sChar not found in sText
 
         '// Declare variables
-        Dim i As Long
         Dim l As Long
 
         '// Initialise variables
@@ -207,7 +206,7 @@ Public Class AllGridUserRpt
         'than backward
 
         For l = 1 To Len(sText)
-            If InStr(sChar, Mid$(sText, CInt(l), 1)) > 0 Then
+            If InStr(sChar, Mid$(sText, l, 1)) > 0 Then
                 '// Record last found position of sChar in sText
                 LastOccurrence = l
             End If
@@ -248,7 +247,7 @@ Public Class AllGridUserRpt
             'Loop through text
             Do Until iPos > iLen Or (iLen - iPos) <= TotalLineLen
                 '// Get first part (line width)
-                sFirstpart = Mid$(sString, 1, CInt(TotalLineLen))
+                sFirstpart = Mid$(sString, 1, TotalLineLen)
                 '// Find last occurrence of " " within first part
 
                 iSpacePosition = LastOccurrence(sFirstpart, " ")
@@ -260,27 +259,27 @@ Public Class AllGridUserRpt
                 If iSpacePosition < TotalLineLen - 15 Then
 
                     '// Split string after the line width
-                    sNewText = sNewText & sSpacePad.PadLeft(CInt(PadLength)) & Trim(sFirstpart) & vbCrLf
+                    sNewText = sNewText & sSpacePad.PadLeft(PadLength) & Trim(sFirstpart) & vbCrLf
                     ' Hard split, taken when the last space in the chunk is before TotalLineLen -
                     ' 15 (position 30 for width 45) or there is none. The next chunk starts right
                     ' after the first TotalLineLen characters. iSpacePosition is set to
                     ' TotalLineLen so iPos advances a full line.
-                    sString = Mid$(sString, CInt(TotalLineLen) + 1, CInt(iLen) - CInt(TotalLineLen))
-                    iSpacePosition = CInt(TotalLineLen)
+                    sString = Mid$(sString, TotalLineLen + 1, iLen - TotalLineLen)
+                    iSpacePosition = TotalLineLen
 
                 Else
                     'Spaces found closer to the line width
 
                     '// Split on last occurrence of a space
-                    sNewText = sNewText & Space(CInt(PadLength)) & Trim(Mid$(sFirstpart, 1, CInt(iSpacePosition))) & vbCrLf
+                    sNewText = sNewText & Space(PadLength) & Trim(Mid$(sFirstpart, 1, iSpacePosition)) & vbCrLf
 
                     '// Store remaining wrapped text in temporary string
-                    sString = Mid$(sFirstpart, CInt(iSpacePosition)) & Mid$(sString, CInt(TotalLineLen) + 1, CInt(iLen) - CInt(TotalLineLen))
+                    sString = Mid$(sFirstpart, iSpacePosition) & Mid$(sString, TotalLineLen + 1, iLen - TotalLineLen)
 
                 End If
 
                 '// Move to first character of temp string
-                iPos = CInt(iPos + iSpacePosition)
+                iPos = iPos + iSpacePosition
 
 
             Loop
@@ -289,7 +288,7 @@ Public Class AllGridUserRpt
             ' TotalLineLen. That tail becomes the last line.
             If Trim(sString) > "" Then
                 '// Add remaining characters in temporary string
-                sNewText = sNewText & Space(CInt(PadLength)) & Trim(sString)
+                sNewText = sNewText & Space(PadLength) & Trim(sString)
             End If
 
         Else
@@ -336,16 +335,16 @@ Public Class AllGridUserRpt
             ' Main Loop for Validation Processing
             '/////////////////////////////////////////////////////////
 
-            If Not IsDBNull(UserListGrid.Rows(CInt(r))("IP Address")) Then
-                If isIP(CStr(UserListGrid.Rows(CInt(r))("IP Address"))) Then
+            If Not IsDBNull(UserListGrid.Rows(r)("IP Address")) Then
+                If isIP(CStr(UserListGrid.Rows(r)("IP Address"))) Then
 
                     ' msiStrComputer must be set before any section runs, because every section
                     ' connects to this value.
-                    msiStrComputer = CStr(UserListGrid.Rows(CInt(r))("IP Address"))
-                    msiStrComputerID = UserListGrid.Rows(CInt(r))("Computer ID").ToString
-                    msiStrUserID = UserListGrid.Rows(CInt(r))("User ID").ToString
-                    msiStrIPAddress = CStr(UserListGrid.Rows(CInt(r))("IP Address"))
-                    msiStrMacAddress = UserListGrid.Rows(CInt(r))("Mac Address").ToString
+                    msiStrComputer = CStr(UserListGrid.Rows(r)("IP Address"))
+                    msiStrComputerID = UserListGrid.Rows(r)("Computer ID").ToString
+                    msiStrUserID = UserListGrid.Rows(r)("User ID").ToString
+                    msiStrIPAddress = CStr(UserListGrid.Rows(r)("IP Address"))
+                    msiStrMacAddress = UserListGrid.Rows(r)("Mac Address").ToString
 
                     ' msiReturnRpt is never cleared in this class, so a second run on the same
                     ' instance appends to the earlier report.
@@ -376,8 +375,7 @@ Public Class AllGridUserRpt
                         msiReturnRpt &= vbCrLf & vbCrLf & ProductInfo()
 
                         msiWorkingON = msiStrComputerID & " - Retrieving Other Installed Products information please wait...."
-                        ' Arguments go in the order computer, user, password, to match the a, b, c
-                        ' mapping in getNonMsiProducts.
+                        ' Arguments go in the order computer, user, password.
                         msiReturnRpt &= vbCrLf & getNonMsiProducts(msiStrComputer, msiStrU, msiStrP) & vbCrLf & vbCrLf
 
                     End If
@@ -625,7 +623,7 @@ Public Class AllGridUserRpt
 
         On Error Resume Next
 
-        Dim objSD
+        Dim objWMIService
         Dim objDCL
         Dim objFileSecuritySetting
         Dim ObjSDresult
@@ -635,23 +633,22 @@ Public Class AllGridUserRpt
         Dim objDictionary_AceFlags
         Dim objSACL
         Dim objDACL
-        Dim objWMIService
+        Dim objLocator
         Dim objOwner
         Dim objSecuritySettings
         Dim objFileSecuritySettings
-        Dim ControlFlag
-        Dim Trustee
+        Dim Ace
         Dim strSource
         Dim sLastCategory As String
         Dim sController
         Dim sVal
         Dim sMask
-        Dim shareMask As Integer
+        Dim PermissionLevel As Integer
         Dim bFirstCFlag
-        Dim sValue
+        Dim objTrustee
         Dim bFirstElement
         Dim bInheritedACE As Boolean
-        Dim iRet
+        Dim iAceNumber
 
         objDictionary_ControlFlags = CreateObject("Scripting.Dictionary")
         objDictionary_ControlFlags.Add("SE_OWNER_DEFAULTED", &H1)
@@ -669,7 +666,7 @@ Public Class AllGridUserRpt
         objDictionary_ControlFlags.Add("SE_SELF_RELATIVE", &H8000)
 
         objDictionary_AccessMask = CreateObject("Scripting.Dictionary")
-        ' Each matching key below raises shareMask to its level, so the widest right sets the
+        ' Each matching key below raises PermissionLevel to its level, so the widest right sets the
         ' Permissions summary: a mask of &H23 (list, add file, traverse) ends at 3. FILE_TRAVERSE,
         ' added after FILE_ADD_FILE, does not lower it.
         objDictionary_AccessMask.Add("FILE_LIST_DIRECTORY", &H1)
@@ -702,20 +699,20 @@ Public Class AllGridUserRpt
         objDictionary_AceType.Add(2, "Audit")
 
         sLastCategory = ""
-        objWMIService = CreateObject("WbemScripting.SWbemLocator")
+        objLocator = CreateObject("WbemScripting.SWbemLocator")
         ' Impersonation level 3 is Impersonate in the WbemScripting enumeration.
-        objWMIService.Security_.ImpersonationLevel = 3
+        objLocator.Security_.ImpersonationLevel = 3
 
         If msiUsedLocalAcct = False Then
 
-            objSD = objWMIService.ConnectServer(msiStrComputer, "root\cimv2", msiStrU, msiStrP)
+            objWMIService = objLocator.ConnectServer(msiStrComputer, "root\cimv2", msiStrU, msiStrP)
         Else
 
-            objSD = objWMIService.ConnectServer(msiStrComputer, "root\cimv2")
+            objWMIService = objLocator.ConnectServer(msiStrComputer, "root\cimv2")
         End If
         ' The folder path is escaped the same way and in the same order, so C:\Data becomes
         ' C:\\Data inside Path='...'.
-        objFileSecuritySetting = objSD.Get("Win32_LogicalFileSecuritySetting.Path='" & Replace(Replace(strFolder, "\", "\\"), "'", "\'") & "'")
+        objFileSecuritySetting = objWMIService.Get("Win32_LogicalFileSecuritySetting.Path='" & Replace(Replace(strFolder, "\", "\\"), "'", "\'") & "'")
 
         '*************************************************************
         ' Loop Printing File only settings
@@ -749,15 +746,15 @@ Public Class AllGridUserRpt
         ' **************
         ' Output File Secruity Control Settings
         '*************
-        ControlFlag = True
+        bFirstCFlag = True
         For Each sController In objDictionary_ControlFlags.Keys
             ' Bitwise And against the flag value; any nonzero result counts as True. ControlFlags
             ' &H8004 lists SE_DACL_PRESENT and then SE_SELF_RELATIVE.
             If objDictionary_ControlFlags(sController) And objSecuritySettings.ControlFlags Then
-                If ControlFlag = True Then
+                If bFirstCFlag = True Then
 
                     strSource = strSource & vbCrLf & "ControlFlags....." & sController
-                    ControlFlag = False
+                    bFirstCFlag = False
                 Else
                     strSource = strSource & vbCrLf & "                 " & sController
                 End If
@@ -778,26 +775,26 @@ Public Class AllGridUserRpt
 
             strSource = strSource & vbCrLf & "     DACL Contents          "
             strSource = strSource & vbCrLf & "---------------------------------"
-            iRet = 1
+            iAceNumber = 1
 
 
-            For Each Trustee In objDACL
+            For Each Ace In objDACL
 
                 ' Reset for each ACE so one trustee's summary does not carry into the next.
-                shareMask = 0
+                PermissionLevel = 0
                 ' ********************
                 'Trustee Information
                 ' ********************
-                sValue = Trustee.Trustee
+                objTrustee = Ace.Trustee
 
-                strSource = strSource & vbCrLf & (iRet) & ". Trustee Name:      " & sValue.Name
-                strSource = strSource & vbCrLf & "   Trustee Domain:    " & sValue.Domain
-                strSource = strSource & vbCrLf & "   Trustee SIDString: " & sValue.SIDString
-                strSource = strSource & vbCrLf & "   AceType:           " & objDictionary_AceType(Trustee.AceType)
+                strSource = strSource & vbCrLf & (iAceNumber) & ". Trustee Name:      " & objTrustee.Name
+                strSource = strSource & vbCrLf & "   Trustee Domain:    " & objTrustee.Domain
+                strSource = strSource & vbCrLf & "   Trustee SIDString: " & objTrustee.SIDString
+                strSource = strSource & vbCrLf & "   AceType:           " & objDictionary_AceType(Ace.AceType)
 
                 bFirstElement = True
                 For Each sVal In objDictionary_AccessMask.Keys
-                    If objDictionary_AccessMask(sVal) And Trustee.AccessMask Then
+                    If objDictionary_AccessMask(sVal) And Ace.AccessMask Then
                         If bFirstElement = True And Not sVal = "FULL CONTROL" Then
                             strSource = strSource & vbCrLf & "   File/FolderAccess.." & NameReverseLookup(sVal)
 
@@ -812,20 +809,20 @@ Public Class AllGridUserRpt
                         ' *******************
 
                         If sVal = "FILE_LIST_DIRECTORY" Then
-                            shareMask = 1
+                            PermissionLevel = 1
                         End If
-                        If sVal = "FILE_TRAVERSE" And shareMask < 2 Then
-                            shareMask = 2
+                        If sVal = "FILE_TRAVERSE" And PermissionLevel < 2 Then
+                            PermissionLevel = 2
                         End If
                         If sVal = "FILE_ADD_FILE" Then
-                            shareMask = 3
+                            PermissionLevel = 3
                         End If
 
                         If sVal = "DELETE" Then
-                            shareMask = 4
+                            PermissionLevel = 4
                         End If
                         If sVal = "WRITE_DAC" Or sVal = "WRITE_OWNER" Then
-                            shareMask = 5
+                            PermissionLevel = 5
                         End If
                     End If
 
@@ -833,41 +830,41 @@ Public Class AllGridUserRpt
 
                 ' Levels 1 to 5 print cumulative permission names, each higher level listing the
                 ' lower ones as well.
-                If shareMask > 0 Then
+                If PermissionLevel > 0 Then
 
-                    If shareMask = 1 Then
+                    If PermissionLevel = 1 Then
                         strSource = strSource & vbCrLf & "   Permissions........READ"
-                        shareMask = 0
+                        PermissionLevel = 0
                     End If
-                    If shareMask = 2 Then
+                    If PermissionLevel = 2 Then
                         strSource = strSource & vbCrLf & "   Permissions........READ & EXECUTE"
                         strSource = strSource & vbCrLf & "                      LIST FOLDER CONTENTS"
                         strSource = strSource & vbCrLf & "                      READ"
-                        shareMask = 0
+                        PermissionLevel = 0
                     End If
-                    If shareMask = 3 Then
+                    If PermissionLevel = 3 Then
                         strSource = strSource & vbCrLf & "   Permissions........READ & EXECUTE"
                         strSource = strSource & vbCrLf & "                      LIST FOLDER CONTENTS"
                         strSource = strSource & vbCrLf & "                      READ"
                         strSource = strSource & vbCrLf & "                      WRITE"
-                        shareMask = 0
+                        PermissionLevel = 0
                     End If
-                    If shareMask = 4 Then
+                    If PermissionLevel = 4 Then
                         strSource = strSource & vbCrLf & "   Permissions........MODIFY"
                         strSource = strSource & vbCrLf & "                      READ & EXECUTE"
                         strSource = strSource & vbCrLf & "                      LIST FOLDER CONTENTS"
                         strSource = strSource & vbCrLf & "                      READ"
                         strSource = strSource & vbCrLf & "                      WRITE"
-                        shareMask = 0
+                        PermissionLevel = 0
                     End If
-                    If shareMask = 5 Then
+                    If PermissionLevel = 5 Then
                         strSource = strSource & vbCrLf & "   Permissions........FULL CONTROL"
                         strSource = strSource & vbCrLf & "                      MODIFY"
                         strSource = strSource & vbCrLf & "                      READ & EXECUTE"
                         strSource = strSource & vbCrLf & "                      LIST FOLDER CONTENTS"
                         strSource = strSource & vbCrLf & "                      READ"
                         strSource = strSource & vbCrLf & "                      WRITE"
-                        shareMask = 0
+                        PermissionLevel = 0
                     End If
                 End If
 
@@ -878,7 +875,7 @@ Public Class AllGridUserRpt
                 bFirstElement = True
                 bInheritedACE = False
                 For Each sVal In objDictionary_AceFlags.Keys
-                    If objDictionary_AceFlags(sVal) And Trustee.AceFlags Then
+                    If objDictionary_AceFlags(sVal) And Ace.AceFlags Then
 
                         ' Only INHERITED_ACE decides the Inheritance line. The other ACE flags are
                         ' not printed for DACL entries.
@@ -895,7 +892,7 @@ Public Class AllGridUserRpt
 
                 strSource = strSource & vbCrLf
 
-                iRet = iRet + 1
+                iAceNumber = iAceNumber + 1
             Next
         End If
 
@@ -910,19 +907,19 @@ Public Class AllGridUserRpt
 
             strSource = strSource & vbCrLf & "     SACL Contents           "
             strSource = strSource & vbCrLf & "---------------------------------"
-            iRet = 1
+            iAceNumber = 1
 
-            For Each Trustee In objSACL
+            For Each Ace In objSACL
 
                 ' ********************
                 'Trustee Information
                 ' ********************
-                sValue = Trustee.Trustee
+                objTrustee = Ace.Trustee
 
-                strSource = strSource & vbCrLf & (iRet) & ". Trustee Name:      " & sValue.Name
-                strSource = strSource & vbCrLf & "   Trustee Domain:    " & sValue.Domain
-                strSource = strSource & vbCrLf & "   Trustee SIDString: " & sValue.SIDString
-                strSource = strSource & vbCrLf & "   AceType:           " & objDictionary_AceType(Trustee.AceType)
+                strSource = strSource & vbCrLf & (iAceNumber) & ". Trustee Name:      " & objTrustee.Name
+                strSource = strSource & vbCrLf & "   Trustee Domain:    " & objTrustee.Domain
+                strSource = strSource & vbCrLf & "   Trustee SIDString: " & objTrustee.SIDString
+                strSource = strSource & vbCrLf & "   AceType:           " & objDictionary_AceType(Ace.AceType)
                 ' ******************
                 'MAskSettings 
                 ' ******************
@@ -931,7 +928,7 @@ Public Class AllGridUserRpt
                 ' SACL entries list the raw access mask names, not the translated ones used for
                 ' the DACL.
                 For Each sVal In objDictionary_AccessMask.Keys
-                    If objDictionary_AccessMask(sVal) And Trustee.AccessMask Then
+                    If objDictionary_AccessMask(sVal) And Ace.AccessMask Then
                         If bFirstElement = True Then
                             strSource = strSource & vbCrLf & "   AccessMask........." & sVal
                             bFirstElement = False
@@ -947,7 +944,7 @@ Public Class AllGridUserRpt
 
                 bFirstElement = True
                 For Each sVal In objDictionary_AceFlags.Keys
-                    If objDictionary_AceFlags(sVal) And Trustee.AceFlags Then
+                    If objDictionary_AceFlags(sVal) And Ace.AceFlags Then
                         If bFirstElement = True Then
                             strSource = strSource & vbCrLf & "   AceFlags..........." & sVal
                             bFirstElement = False
@@ -958,7 +955,7 @@ Public Class AllGridUserRpt
                 Next
 
                 strSource = strSource & vbCrLf
-                iRet = iRet + 1
+                iAceNumber = iAceNumber + 1
             Next
 
         End If
@@ -967,8 +964,8 @@ Public Class AllGridUserRpt
 
         ShareAccess = CStr(strSource)
         objFileSecuritySetting = Nothing
-        objSD = Nothing
         objWMIService = Nothing
+        objLocator = Nothing
     End Function
     Private Function OperatingSystem() As String
 
@@ -976,8 +973,8 @@ Public Class AllGridUserRpt
         ' whatever text was built.
         On Error Resume Next
 
-        Dim objPhysMem As Object
-        Dim objWMIService As ManagementObjectSearcher
+        Dim objItem As Object
+        Dim objSearcher As ManagementObjectSearcher
         Dim Query As ObjectQuery
         Dim objScope As ManagementScope
         Dim strComputer As String
@@ -999,9 +996,9 @@ Public Class AllGridUserRpt
         objScope.Connect()
 
         Query = New ObjectQuery("Select  *  from  Win32_OperatingSystem")
-        objWMIService = New ManagementObjectSearcher(objScope, Query)
+        objSearcher = New ManagementObjectSearcher(objScope, Query)
 
-        For Each objPhysMem In objWMIService.Get
+        For Each objItem In objSearcher.Get
 
             strResults &= vbCrLf & "--------------- Operating System Configuration ---------------" & vbCrLf
             ' "|\" must be replaced before "|". Name holds the caption, the Windows directory and
@@ -1010,42 +1007,42 @@ Public Class AllGridUserRpt
             ' Install Directory. "Cap|C:\WINDOWS|\Device\Harddisk0\Partition1" gives the line
             ' "Cap", then "Install Directory: C:\WINDOWS", then "Partion:
             ' Device\Harddisk0\Partition1", without the leading backslash.
-            strResults &= "Name:              " & Replace(Replace(objPhysMem("Name").ToString, "|\", vbCrLf & "Partion:           "), "|", vbCrLf & "Install Directory: ") & vbCrLf
-            strResults &= "Caption:           " & Trim(objPhysMem("Caption").ToString) & vbCrLf
-            strResults &= "CurrentTimeZone:   " & Trim(objPhysMem("CurrentTimeZone").ToString) & vbCrLf
+            strResults &= "Name:              " & Replace(Replace(objItem("Name").ToString, "|\", vbCrLf & "Partion:           "), "|", vbCrLf & "Install Directory: ") & vbCrLf
+            strResults &= "Caption:           " & Trim(objItem("Caption").ToString) & vbCrLf
+            strResults &= "CurrentTimeZone:   " & Trim(objItem("CurrentTimeZone").ToString) & vbCrLf
             'Winform textbox has trouble displaying the date's time order. It seems to 
             'reverse the minutes and hour display places. I have seperated the date and time numbers
             'to force them to display correctly with out any formating of the date method
-            strResults &= "LastBootUpTime:    " & Mid$(Trim(objPhysMem("LastBootUpTime").ToString), 5, 2) & "/" & _
-                      Mid$(Trim(objPhysMem("LastBootUpTime").ToString), 7, 2) & "/" & _
-                      Mid$(Trim(objPhysMem("LastBootUpTime").ToString), 1, 4) & " " & _
-                      Mid$(Trim(objPhysMem("LastBootUpTime").ToString), 9, 2) & ":" & _
-                      Mid$(Trim(objPhysMem("LastBootUpTime").ToString), 11, 2) & ":" & _
-                      Mid$(Trim(objPhysMem("LastBootUpTime").ToString), 13, 2) & vbCrLf
+            strResults &= "LastBootUpTime:    " & Mid$(Trim(objItem("LastBootUpTime").ToString), 5, 2) & "/" & _
+                      Mid$(Trim(objItem("LastBootUpTime").ToString), 7, 2) & "/" & _
+                      Mid$(Trim(objItem("LastBootUpTime").ToString), 1, 4) & " " & _
+                      Mid$(Trim(objItem("LastBootUpTime").ToString), 9, 2) & ":" & _
+                      Mid$(Trim(objItem("LastBootUpTime").ToString), 11, 2) & ":" & _
+                      Mid$(Trim(objItem("LastBootUpTime").ToString), 13, 2) & vbCrLf
 
             ' Same slicing as LastBootUpTime. A WMI datetime starts yyyymmddHHMMSS followed by
             ' fractions and a UTC offset. Characters 5-6, 7-8 and 1-4 give mm/dd/yyyy, 9-14 give
             ' the time, and the offset is dropped.
-            strResults &= "LocalDateTime:     " & Mid$(Trim(objPhysMem("LocalDateTime").ToString), 5, 2) & "/" & _
-                     Mid$(Trim(objPhysMem("LocalDateTime").ToString), 7, 2) & "/" & _
-                     Mid$(Trim(objPhysMem("LocalDateTime").ToString), 1, 4) & " " & _
-                     Mid$(Trim(objPhysMem("LocalDateTime").ToString), 9, 2) & ":" & _
-                     Mid$(Trim(objPhysMem("LocalDateTime").ToString), 11, 2) & ":" & _
-                     Mid$(Trim(objPhysMem("LocalDateTime").ToString), 13, 2) & vbCrLf
+            strResults &= "LocalDateTime:     " & Mid$(Trim(objItem("LocalDateTime").ToString), 5, 2) & "/" & _
+                     Mid$(Trim(objItem("LocalDateTime").ToString), 7, 2) & "/" & _
+                     Mid$(Trim(objItem("LocalDateTime").ToString), 1, 4) & " " & _
+                     Mid$(Trim(objItem("LocalDateTime").ToString), 9, 2) & ":" & _
+                     Mid$(Trim(objItem("LocalDateTime").ToString), 11, 2) & ":" & _
+                     Mid$(Trim(objItem("LocalDateTime").ToString), 13, 2) & vbCrLf
 
-            strResults &= "Locale:            " & Trim(objPhysMem("Locale").ToString) & vbCrLf
-            strResults &= "Manufacturer:      " & Trim(objPhysMem("Manufacturer").ToString) & vbCrLf
-            strResults &= "OSType:            " & Trim(objPhysMem("OSType").ToString) & vbCrLf
-            strResults &= "Version:           " & Trim(objPhysMem("Version").ToString) & vbCrLf
-            strResults &= "Service Pack:      " & Trim(objPhysMem("ServicePackMajorVersion").ToString)
-            strResults &= "." & Trim(objPhysMem("ServicePackMinorVersion").ToString) & vbCrLf
+            strResults &= "Locale:            " & Trim(objItem("Locale").ToString) & vbCrLf
+            strResults &= "Manufacturer:      " & Trim(objItem("Manufacturer").ToString) & vbCrLf
+            strResults &= "OSType:            " & Trim(objItem("OSType").ToString) & vbCrLf
+            strResults &= "Version:           " & Trim(objItem("Version").ToString) & vbCrLf
+            strResults &= "Service Pack:      " & Trim(objItem("ServicePackMajorVersion").ToString)
+            strResults &= "." & Trim(objItem("ServicePackMinorVersion").ToString) & vbCrLf
 
-            strResults &= "Windows Directory: " & Trim(objPhysMem("WindowsDirectory").ToString) & vbCrLf
+            strResults &= "Windows Directory: " & Trim(objItem("WindowsDirectory").ToString) & vbCrLf
         Next
 
         OperatingSystem = strResults
-        objWMIService = Nothing
-        objPhysMem = Nothing
+        objSearcher = Nothing
+        objItem = Nothing
         oconn = Nothing
         objScope = Nothing
     End Function
@@ -1053,24 +1050,14 @@ Public Class AllGridUserRpt
 
         On Error Resume Next
 
-        Dim sAdapterLabelThisTime, sAdapterLabelLastTime, sAdapterSeparatorLine As String
-        Dim objPhysMem As Object
-        Dim objWMIService As ManagementObjectSearcher
+        Dim objItem As Object
+        Dim objSearcher As ManagementObjectSearcher
         Dim Query As ObjectQuery
         Dim objScope As ManagementScope
         Dim strComputer As String
         Dim oconn As ConnectionOptions
         Dim strResults As String = ""
         Dim iCounter As Object
-        Dim jCounter As Integer
-        Dim mCounter As Integer
-        Dim nCounter As Integer
-        Dim eCounter As Integer
-        Dim xCounter As Integer
-        Dim wCounter As Integer
-        Dim vCounter As Integer
-        Dim pCounter As Integer
-        Dim gCounter As Integer
 
         strComputer = msiStrComputer
         oconn = New ConnectionOptions
@@ -1089,117 +1076,117 @@ Public Class AllGridUserRpt
 
         ' Only adapter configurations with IP enabled are returned.
         Query = New ObjectQuery("Select  *  from  Win32_NetworkAdapterConfiguration where IPEnabled=TRUE")
-        objWMIService = New ManagementObjectSearcher(objScope, Query)
+        objSearcher = New ManagementObjectSearcher(objScope, Query)
 
-        For Each objPhysMem In objWMIService.Get
+        For Each objItem In objSearcher.Get
 
             strResults &= vbCrLf & "------------ Network Adapter Configuration  ----------" & vbCrLf
-            strResults &= "Arp Always Source Route =           " & Trim(objPhysMem("ArpAlwaysSourceRoute").ToString) & vbCrLf
-            strResults &= "Arp Use Ether SNAP =                " & Trim(objPhysMem("ArpUseEtherSNAP").ToString) & vbCrLf
-            strResults &= "Caption =                           " & Trim(objPhysMem("Caption").ToString) & vbCrLf
+            strResults &= "Arp Always Source Route =           " & Trim(objItem("ArpAlwaysSourceRoute").ToString) & vbCrLf
+            strResults &= "Arp Use Ether SNAP =                " & Trim(objItem("ArpUseEtherSNAP").ToString) & vbCrLf
+            strResults &= "Caption =                           " & Trim(objItem("Caption").ToString) & vbCrLf
 
-            strResults &= "Database Path =                     " & Trim(objPhysMem("DatabasePath").ToString) & vbCrLf
-            strResults &= "Dead GW Detect Enabled =            " & Trim(objPhysMem("DeadGWDetectEnabled").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("DefaultIPGateway")) Step 1
-                strResults &= "Default gateway:                    " & objPhysMem("DefaultIPGateway")(iCounter).ToString & vbCrLf
+            strResults &= "Database Path =                     " & Trim(objItem("DatabasePath").ToString) & vbCrLf
+            strResults &= "Dead GW Detect Enabled =            " & Trim(objItem("DeadGWDetectEnabled").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("DefaultIPGateway")) Step 1
+                strResults &= "Default gateway:                    " & objItem("DefaultIPGateway")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "Default TOS =                       " & Trim(objPhysMem("DefaultTOS").ToString) & vbCrLf
-            strResults &= "Default TTL =                       " & Trim(objPhysMem("DefaultTTL").ToString) & vbCrLf
+            strResults &= "Default TOS =                       " & Trim(objItem("DefaultTOS").ToString) & vbCrLf
+            strResults &= "Default TTL =                       " & Trim(objItem("DefaultTTL").ToString) & vbCrLf
 
             ' A pad of 36 matches the width of the "Description =" label above, so wrapped lines
             ' line up under the value.
-            strResults &= "Description =                       " & SplitMe(Trim(objPhysMem("Description").ToString), 45, 36) & vbCrLf
+            strResults &= "Description =                       " & SplitMe(Trim(objItem("Description").ToString), 45, 36) & vbCrLf
 
-            strResults &= "DHCP Enabled =                      " & Trim(objPhysMem("DHCPEnabled").ToString) & vbCrLf
+            strResults &= "DHCP Enabled =                      " & Trim(objItem("DHCPEnabled").ToString) & vbCrLf
             ' The lease times use the same positional slicing of a WMI datetime as the operating
             ' system section.
-            strResults &= "DHCP Lease Expires:                 " & Mid$(Trim(objPhysMem("DHCPLeaseExpires").ToString), 5, 2) & "/" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseExpires").ToString), 7, 2) & "/" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseExpires").ToString), 1, 4) & " " & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseExpires").ToString), 9, 2) & ":" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseExpires").ToString), 11, 2) & ":" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseExpires").ToString), 13, 2) & vbCrLf
+            strResults &= "DHCP Lease Expires:                 " & Mid$(Trim(objItem("DHCPLeaseExpires").ToString), 5, 2) & "/" & _
+                          Mid$(Trim(objItem("DHCPLeaseExpires").ToString), 7, 2) & "/" & _
+                          Mid$(Trim(objItem("DHCPLeaseExpires").ToString), 1, 4) & " " & _
+                          Mid$(Trim(objItem("DHCPLeaseExpires").ToString), 9, 2) & ":" & _
+                          Mid$(Trim(objItem("DHCPLeaseExpires").ToString), 11, 2) & ":" & _
+                          Mid$(Trim(objItem("DHCPLeaseExpires").ToString), 13, 2) & vbCrLf
 
-            strResults &= "DHCP Lease Obtained:                " & Mid$(Trim(objPhysMem("DHCPLeaseObtained").ToString), 5, 2) & "/" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseObtained").ToString), 7, 2) & "/" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseObtained").ToString), 1, 4) & " " & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseObtained").ToString), 9, 2) & ":" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseObtained").ToString), 11, 2) & ":" & _
-                          Mid$(Trim(objPhysMem("DHCPLeaseObtained").ToString), 13, 2) & vbCrLf
-            strResults &= "DHCP Server =                       " & Trim(objPhysMem("DHCPServer").ToString) & vbCrLf
-            strResults &= "DNS Domain =                        " & Trim(objPhysMem("DNSDomain").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("DNSDomainSuffixSearchOrder")) Step 1
-                strResults &= "DNS Domain Suffix Search Order: " & objPhysMem("DNSDomainSuffixSearchOrder")(iCounter).ToString & vbCrLf
+            strResults &= "DHCP Lease Obtained:                " & Mid$(Trim(objItem("DHCPLeaseObtained").ToString), 5, 2) & "/" & _
+                          Mid$(Trim(objItem("DHCPLeaseObtained").ToString), 7, 2) & "/" & _
+                          Mid$(Trim(objItem("DHCPLeaseObtained").ToString), 1, 4) & " " & _
+                          Mid$(Trim(objItem("DHCPLeaseObtained").ToString), 9, 2) & ":" & _
+                          Mid$(Trim(objItem("DHCPLeaseObtained").ToString), 11, 2) & ":" & _
+                          Mid$(Trim(objItem("DHCPLeaseObtained").ToString), 13, 2) & vbCrLf
+            strResults &= "DHCP Server =                       " & Trim(objItem("DHCPServer").ToString) & vbCrLf
+            strResults &= "DNS Domain =                        " & Trim(objItem("DNSDomain").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("DNSDomainSuffixSearchOrder")) Step 1
+                strResults &= "DNS Domain Suffix Search Order: " & objItem("DNSDomainSuffixSearchOrder")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "DNS Enabled For WINS Resolution =   " & Trim(objPhysMem("DNSEnabledForWINSResolution").ToString) & vbCrLf
-            strResults &= "ADNS Host Name =                    " & Trim(objPhysMem("DNSHostName").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("DNSServerSearchOrder")) Step 1
-                strResults &= "DNS Server Search Order:            " & objPhysMem("DNSServerSearchOrder")(iCounter).ToString & vbCrLf
+            strResults &= "DNS Enabled For WINS Resolution =   " & Trim(objItem("DNSEnabledForWINSResolution").ToString) & vbCrLf
+            strResults &= "ADNS Host Name =                    " & Trim(objItem("DNSHostName").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("DNSServerSearchOrder")) Step 1
+                strResults &= "DNS Server Search Order:            " & objItem("DNSServerSearchOrder")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "Domain DNS Registration Enabled =   " & Trim(objPhysMem("DomainDNSRegistrationEnabled").ToString) & vbCrLf
+            strResults &= "Domain DNS Registration Enabled =   " & Trim(objItem("DomainDNSRegistrationEnabled").ToString) & vbCrLf
 
-            strResults &= "Forward Buffer Memory =             " & Trim(objPhysMem("ForwardBufferMemory").ToString) & vbCrLf
-            strResults &= "Full DNS Registration Enabled =     " & Trim(objPhysMem("FullDNSRegistrationEnabled").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("GatewayCostMetric")) Step 1
-                strResults &= "Gateway Cost Metric:                " & objPhysMem("GatewayCostMetric")(iCounter).ToString & vbCrLf
+            strResults &= "Forward Buffer Memory =             " & Trim(objItem("ForwardBufferMemory").ToString) & vbCrLf
+            strResults &= "Full DNS Registration Enabled =     " & Trim(objItem("FullDNSRegistrationEnabled").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("GatewayCostMetric")) Step 1
+                strResults &= "Gateway Cost Metric:                " & objItem("GatewayCostMetric")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "IGMP Level =                        " & Trim(objPhysMem("IGMPLevel").ToString) & vbCrLf
-            strResults &= "Index =                             " & Trim(objPhysMem("Index").ToString) & vbCrLf
-            strResults &= "Interface Index =                   " & Trim(objPhysMem("InterfaceIndex").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("IPAddress")) Step 1
-                strResults &= "IP Address:                         " & objPhysMem("IPAddress")(iCounter).ToString & vbCrLf
+            strResults &= "IGMP Level =                        " & Trim(objItem("IGMPLevel").ToString) & vbCrLf
+            strResults &= "Index =                             " & Trim(objItem("Index").ToString) & vbCrLf
+            strResults &= "Interface Index =                   " & Trim(objItem("InterfaceIndex").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("IPAddress")) Step 1
+                strResults &= "IP Address:                         " & objItem("IPAddress")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "IP Connection Metric =              " & Trim(objPhysMem("IPConnectionMetric").ToString) & vbCrLf
-            strResults &= "IP Enabled =                        " & Trim(objPhysMem("IPEnabled").ToString) & vbCrLf
-            strResults &= "IP Filter Security Enabled =        " & Trim(objPhysMem("IPFilterSecurityEnabled").ToString) & vbCrLf
-            strResults &= "IP Port Security Enabled =          " & Trim(objPhysMem("IPPortSecurityEnabled").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("IPSecPermitIPProtocols")) Step 1
-                strResults &= "IP Sec Permit IP Protocols:         " & objPhysMem("IPSecPermitIPProtocols")(iCounter).ToString & vbCrLf
+            strResults &= "IP Connection Metric =              " & Trim(objItem("IPConnectionMetric").ToString) & vbCrLf
+            strResults &= "IP Enabled =                        " & Trim(objItem("IPEnabled").ToString) & vbCrLf
+            strResults &= "IP Filter Security Enabled =        " & Trim(objItem("IPFilterSecurityEnabled").ToString) & vbCrLf
+            strResults &= "IP Port Security Enabled =          " & Trim(objItem("IPPortSecurityEnabled").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("IPSecPermitIPProtocols")) Step 1
+                strResults &= "IP Sec Permit IP Protocols:         " & objItem("IPSecPermitIPProtocols")(iCounter).ToString & vbCrLf
             Next
-            For iCounter = 0 To UBound(objPhysMem("IPSecPermitTCPPorts")) Step 1
-                strResults &= "IP Sec Permit TCP Ports:            " & objPhysMem("IPSecPermitTCPPorts")(iCounter).ToString & vbCrLf
+            For iCounter = 0 To UBound(objItem("IPSecPermitTCPPorts")) Step 1
+                strResults &= "IP Sec Permit TCP Ports:            " & objItem("IPSecPermitTCPPorts")(iCounter).ToString & vbCrLf
             Next
-            For iCounter = 0 To UBound(objPhysMem("IPSecPermitUDPPorts")) Step 1
-                strResults &= "IP Sec Permit UDP Ports:            " & objPhysMem("IPSecPermitUDPPorts")(iCounter).ToString & vbCrLf
+            For iCounter = 0 To UBound(objItem("IPSecPermitUDPPorts")) Step 1
+                strResults &= "IP Sec Permit UDP Ports:            " & objItem("IPSecPermitUDPPorts")(iCounter).ToString & vbCrLf
             Next
-            For iCounter = 0 To UBound(objPhysMem("IPSubnet")) Step 1
-                strResults &= "IP Subnet:                          " & objPhysMem("IPSubnet")(iCounter).ToString & vbCrLf
+            For iCounter = 0 To UBound(objItem("IPSubnet")) Step 1
+                strResults &= "IP Subnet:                          " & objItem("IPSubnet")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "IP Use Zero Broadcast =             " & Trim(objPhysMem("IPUseZeroBroadcast").ToString) & vbCrLf
-            strResults &= "IPX Address =                       " & Trim(objPhysMem("IPXAddress").ToString) & vbCrLf
-            strResults &= "IPX Enabled =                       " & Trim(objPhysMem("IPXEnabled").ToString) & vbCrLf
-            For iCounter = 0 To UBound(objPhysMem("IPXFrameType")) Step 1
-                strResults &= "IPX Frame Type:                     " & objPhysMem("IPXFrameType")(iCounter).ToString & vbCrLf
+            strResults &= "IP Use Zero Broadcast =             " & Trim(objItem("IPUseZeroBroadcast").ToString) & vbCrLf
+            strResults &= "IPX Address =                       " & Trim(objItem("IPXAddress").ToString) & vbCrLf
+            strResults &= "IPX Enabled =                       " & Trim(objItem("IPXEnabled").ToString) & vbCrLf
+            For iCounter = 0 To UBound(objItem("IPXFrameType")) Step 1
+                strResults &= "IPX Frame Type:                     " & objItem("IPXFrameType")(iCounter).ToString & vbCrLf
             Next
-            strResults &= "IPX Media Type =                    " & Trim(objPhysMem("IPXMediaType").ToString) & vbCrLf
-            strResults &= "IPX Network Number =                " & Trim(objPhysMem("IPXNetworkNumber[]").ToString) & vbCrLf
-            strResults &= "IPX Virtual Net Number =            " & Trim(objPhysMem("IPXVirtualNetNumber").ToString) & vbCrLf
-            strResults &= "Keep Alive Interval =               " & Trim(objPhysMem("KeepAliveInterval").ToString) & vbCrLf
-            strResults &= "Keep Alive Time =                   " & Trim(objPhysMem("KeepAliveTime").ToString) & vbCrLf
-            strResults &= "MAC Address =                       " & Trim(objPhysMem("MACAddress").ToString) & vbCrLf
-            strResults &= "MTU =                               " & Trim(objPhysMem("MTU").ToString) & vbCrLf
-            strResults &= "Num Forward Packets =               " & Trim(objPhysMem("NumForwardPackets").ToString) & vbCrLf
-            strResults &= "PMTU BH Detect Enabled =            " & Trim(objPhysMem("PMTUBHDetectEnabled").ToString) & vbCrLf
-            strResults &= "PMTU Discovery Enabled =            " & Trim(objPhysMem("PMTUDiscoveryEnabled").ToString) & vbCrLf
-            strResults &= "Service Name =                      " & Trim(objPhysMem("ServiceName").ToString) & vbCrLf
-            strResults &= "Setting ID =                        " & Trim(objPhysMem("SettingID").ToString) & vbCrLf
-            strResults &= "Tcpip Netbios Options =             " & Trim(objPhysMem("TcpipNetbiosOptions").ToString) & vbCrLf
-            strResults &= "Tcp Max Connect Retransmissions =   " & Trim(objPhysMem("TcpMaxConnectRetransmissions").ToString) & vbCrLf
-            strResults &= "Tcp Max Data Retransmissions =      " & Trim(objPhysMem("TcpMaxDataRetransmissions").ToString) & vbCrLf
-            strResults &= "Tcp Num Connections =               " & Trim(objPhysMem("TcpNumConnections").ToString) & vbCrLf
-            strResults &= "Tcp Use RFC1122 Urgent Pointer =    " & Trim(objPhysMem("TcpUseRFC1122UrgentPointer").ToString) & vbCrLf
-            strResults &= "Tcp Window Size =                   " & Trim(objPhysMem("TcpWindowSize").ToString) & vbCrLf
-            strResults &= "WINS Enable LMHosts Lookup =        " & Trim(objPhysMem("WINSEnableLMHostsLookup").ToString) & vbCrLf
-            strResults &= "WINS Host Lookup File =             " & Trim(objPhysMem("WINSHostLookupFile").ToString) & vbCrLf
-            strResults &= "WINS Primary Server =               " & Trim(objPhysMem("WINSPrimaryServer").ToString) & vbCrLf
-            strResults &= "WINS Scope ID =                     " & Trim(objPhysMem("WINSScopeID").ToString) & vbCrLf
-            strResults &= "WINS Secondary Server =             " & Trim(objPhysMem("WINSSecondaryServer").ToString) & vbCrLf
+            strResults &= "IPX Media Type =                    " & Trim(objItem("IPXMediaType").ToString) & vbCrLf
+            strResults &= "IPX Network Number =                " & Trim(objItem("IPXNetworkNumber[]").ToString) & vbCrLf
+            strResults &= "IPX Virtual Net Number =            " & Trim(objItem("IPXVirtualNetNumber").ToString) & vbCrLf
+            strResults &= "Keep Alive Interval =               " & Trim(objItem("KeepAliveInterval").ToString) & vbCrLf
+            strResults &= "Keep Alive Time =                   " & Trim(objItem("KeepAliveTime").ToString) & vbCrLf
+            strResults &= "MAC Address =                       " & Trim(objItem("MACAddress").ToString) & vbCrLf
+            strResults &= "MTU =                               " & Trim(objItem("MTU").ToString) & vbCrLf
+            strResults &= "Num Forward Packets =               " & Trim(objItem("NumForwardPackets").ToString) & vbCrLf
+            strResults &= "PMTU BH Detect Enabled =            " & Trim(objItem("PMTUBHDetectEnabled").ToString) & vbCrLf
+            strResults &= "PMTU Discovery Enabled =            " & Trim(objItem("PMTUDiscoveryEnabled").ToString) & vbCrLf
+            strResults &= "Service Name =                      " & Trim(objItem("ServiceName").ToString) & vbCrLf
+            strResults &= "Setting ID =                        " & Trim(objItem("SettingID").ToString) & vbCrLf
+            strResults &= "Tcpip Netbios Options =             " & Trim(objItem("TcpipNetbiosOptions").ToString) & vbCrLf
+            strResults &= "Tcp Max Connect Retransmissions =   " & Trim(objItem("TcpMaxConnectRetransmissions").ToString) & vbCrLf
+            strResults &= "Tcp Max Data Retransmissions =      " & Trim(objItem("TcpMaxDataRetransmissions").ToString) & vbCrLf
+            strResults &= "Tcp Num Connections =               " & Trim(objItem("TcpNumConnections").ToString) & vbCrLf
+            strResults &= "Tcp Use RFC1122 Urgent Pointer =    " & Trim(objItem("TcpUseRFC1122UrgentPointer").ToString) & vbCrLf
+            strResults &= "Tcp Window Size =                   " & Trim(objItem("TcpWindowSize").ToString) & vbCrLf
+            strResults &= "WINS Enable LMHosts Lookup =        " & Trim(objItem("WINSEnableLMHostsLookup").ToString) & vbCrLf
+            strResults &= "WINS Host Lookup File =             " & Trim(objItem("WINSHostLookupFile").ToString) & vbCrLf
+            strResults &= "WINS Primary Server =               " & Trim(objItem("WINSPrimaryServer").ToString) & vbCrLf
+            strResults &= "WINS Scope ID =                     " & Trim(objItem("WINSScopeID").ToString) & vbCrLf
+            strResults &= "WINS Secondary Server =             " & Trim(objItem("WINSSecondaryServer").ToString) & vbCrLf
             strResults &= "-------------------------------------------------" & vbCrLf
 
         Next
-        tAdap = CStr(strResults)
-        objWMIService = Nothing
-        objPhysMem = Nothing
+        tAdap = strResults
+        objSearcher = Nothing
+        objItem = Nothing
         oconn = Nothing
         objScope = Nothing
 
@@ -1209,8 +1196,8 @@ Public Class AllGridUserRpt
 
         On Error Resume Next
 
-        Dim objPhysMem As Object
-        Dim objWMIService As ManagementObjectSearcher
+        Dim objItem As Object
+        Dim objSearcher As ManagementObjectSearcher
         Dim Query As ObjectQuery
         Dim objScope As ManagementScope
         Dim strComputer As String
@@ -1233,44 +1220,44 @@ Public Class AllGridUserRpt
 
         Query = New ObjectQuery("Select  *  from  Win32_LogonSession")
         Query = New ObjectQuery("Select  *  from  Win32_UserAccount")
-        objWMIService = New ManagementObjectSearcher(objScope, Query)
+        objSearcher = New ManagementObjectSearcher(objScope, Query)
 
         strResults &= "--------------------- Network Logins ----------------------" & vbCrLf
-        For Each objPhysMem In objWMIService.Get
+        For Each objItem In objSearcher.Get
             ' Accounts whose Caption contains NT AUTHORITY are left out of the report.
-            If InStr(Trim(objPhysMem("Caption").ToString), "NT AUTHORITY") <= 0 Then
-                strResults &= "Name =               " & Trim(objPhysMem("Name").ToString) & vbCrLf
-                strResults &= "AccountType =        " & Trim(objPhysMem("AccountType").ToString) & vbCrLf
-                strResults &= "Caption =            " & Trim(objPhysMem("Caption").ToString) & vbCrLf
+            If InStr(Trim(objItem("Caption").ToString), "NT AUTHORITY") <= 0 Then
+                strResults &= "Name =               " & Trim(objItem("Name").ToString) & vbCrLf
+                strResults &= "AccountType =        " & Trim(objItem("AccountType").ToString) & vbCrLf
+                strResults &= "Caption =            " & Trim(objItem("Caption").ToString) & vbCrLf
                 ' A pad of 21 matches the width of the "Description =" label in this section.
-                strResults &= "Description =        " & SplitMe(Trim(objPhysMem("Description").ToString), 45, 21) & vbCrLf
-                strResults &= "Disabled =           " & Trim(objPhysMem("Disabled").ToString) & vbCrLf
-                strResults &= "Domain =             " & Trim(objPhysMem("Domain").ToString) & vbCrLf
-                strResults &= "InstallDate =        " & Trim(objPhysMem("InstallDate").ToString) & vbCrLf
-                strResults &= "LocalAccount =       " & Trim(objPhysMem("LocalAccount").ToString) & vbCrLf
-                strResults &= "Lockout =            " & Trim(objPhysMem("Lockout").ToString) & vbCrLf
-                strResults &= "FullName =           " & Trim(objPhysMem("FullName").ToString) & vbCrLf
-                strResults &= "PasswordChangeable = " & Trim(objPhysMem("PasswordChangeable").ToString) & vbCrLf
-                strResults &= "PasswordExpires =    " & Trim(objPhysMem("PasswordExpires").ToString) & vbCrLf
-                strResults &= "PasswordRequired =   " & Trim(objPhysMem("PasswordRequired").ToString) & vbCrLf
-                strResults &= "SID =                " & Trim(objPhysMem("SID").ToString) & vbCrLf
-                strResults &= "SIDType =            " & Trim(objPhysMem("SIDType").ToString) & vbCrLf
-                strResults &= "Status =             " & Trim(objPhysMem("Status").ToString) & vbCrLf
+                strResults &= "Description =        " & SplitMe(Trim(objItem("Description").ToString), 45, 21) & vbCrLf
+                strResults &= "Disabled =           " & Trim(objItem("Disabled").ToString) & vbCrLf
+                strResults &= "Domain =             " & Trim(objItem("Domain").ToString) & vbCrLf
+                strResults &= "InstallDate =        " & Trim(objItem("InstallDate").ToString) & vbCrLf
+                strResults &= "LocalAccount =       " & Trim(objItem("LocalAccount").ToString) & vbCrLf
+                strResults &= "Lockout =            " & Trim(objItem("Lockout").ToString) & vbCrLf
+                strResults &= "FullName =           " & Trim(objItem("FullName").ToString) & vbCrLf
+                strResults &= "PasswordChangeable = " & Trim(objItem("PasswordChangeable").ToString) & vbCrLf
+                strResults &= "PasswordExpires =    " & Trim(objItem("PasswordExpires").ToString) & vbCrLf
+                strResults &= "PasswordRequired =   " & Trim(objItem("PasswordRequired").ToString) & vbCrLf
+                strResults &= "SID =                " & Trim(objItem("SID").ToString) & vbCrLf
+                strResults &= "SIDType =            " & Trim(objItem("SIDType").ToString) & vbCrLf
+                strResults &= "Status =             " & Trim(objItem("Status").ToString) & vbCrLf
                 strResults &= "-----------------------------------------" & vbCrLf
             End If
         Next
 
-        NetworkLoginInfo = CStr(strResults)
-        objWMIService = Nothing
-        objPhysMem = Nothing
+        NetworkLoginInfo = strResults
+        objSearcher = Nothing
+        objItem = Nothing
         oconn = Nothing
         objScope = Nothing
 
     End Function
     ''' <summary>
-    ''' a is the host, b the user name and c the password.
+    ''' Lists the other installed products of strHost, logging on as strUser with strPass.
     ''' </summary>
-    Private Function getNonMsiProducts(ByVal a As String, ByVal b As String, ByVal c As String) As String
+    Private Function getNonMsiProducts(ByVal strHost As String, ByVal strUser As String, ByVal strPass As String) As String
 
         On Error Resume Next
 
@@ -1279,7 +1266,7 @@ Public Class AllGridUserRpt
         Dim sName As String
         Dim sVer As String
         Dim sResult As String
-        Dim sDName As Object
+        Dim sDisplayVersion As Object
         Dim sNames As Object
         Dim objLocalWbemLocator As Object
         Dim regProv As Object
@@ -1289,10 +1276,6 @@ Public Class AllGridUserRpt
         Dim desc As Object
         Dim subkey As String
         Dim sTitle As String = ""
-
-        Dim strHost As Object = a
-        Dim strPass As Object = c
-        Dim strUser As Object = b
         Dim objWMIService As Object
 
         objLocalWbemLocator = CreateObject("WbemScripting.SWbemLocator")
@@ -1321,8 +1304,8 @@ Public Class AllGridUserRpt
 
         For Each sKey In keys
             sResult = ""
-            ' sDName carries the version across the values of one key and is cleared for each key.
-            sDName = ""
+            ' sDisplayVersion carries the version across the values of one key and is cleared for each key.
+            sDisplayVersion = ""
             regProv.EnumValues(&H80000002, subkey & sKey, DNames)
             ' EnumValues leaves DNames as Nothing for a key with no values.
             If Not IsNothing(DNames) Then
@@ -1339,7 +1322,7 @@ Public Class AllGridUserRpt
                     If desc = "DisplayVersion" Then
                         regProv.GetStringValue(&H80000002, subkey & sKey, "DisplayVersion", sVer)
                         If Trim(sVer) <> "" And Not IsDBNull(sVer) Then
-                            sDName = sVer
+                            sDisplayVersion = sVer
                         End If
                     End If
                     sVer = ""
@@ -1361,17 +1344,17 @@ Public Class AllGridUserRpt
                     sNames = sNames & sResult
 
 
-                    If Not IsNothing(sDName) Then
-                        If Trim(CStr(sDName)) <> "" And Not IsDBNull(sDName) Then
+                    If Not IsNothing(sDisplayVersion) Then
+                        If Trim(CStr(sDisplayVersion)) <> "" And Not IsDBNull(sDisplayVersion) Then
                             sNames = sNames & "   Version: "
-                            sNames = sNames & Trim(CStr(sDName))
+                            sNames = sNames & Trim(CStr(sDisplayVersion))
                         End If
                     End If
 
                     sNames = sNames & vbCrLf
                     ' Entries wrap at 80 characters with a 5-space indent on continuation lines.
                     result &= SplitMe(CStr(sNames), 80, 5)
-                    iRowCounter = CLng(iRowCounter + 1)
+                    iRowCounter = iRowCounter + 1
 
                 End If
 
@@ -1379,7 +1362,7 @@ Public Class AllGridUserRpt
 
         Next
 
-        getNonMsiProducts = CStr(result)
+        getNonMsiProducts = result
 
         objWMIService = Nothing
         regProv = Nothing
@@ -1390,7 +1373,7 @@ Public Class AllGridUserRpt
 
         On Error Resume Next
 
-        Dim objPhysMem As Object
+        Dim objItem As Object
         Dim objWMIService As Object
         Dim iRowCounter As Long
         Dim objScope As ManagementScope
@@ -1414,16 +1397,16 @@ Public Class AllGridUserRpt
         strResults &= vbCrLf & "------------ MSI Installed Products ------------ " & vbCrLf
         Dim colItems As Object = objWMIService.ExecQuery("Select  *  from  Win32_Product")
         iRowCounter = 1
-        For Each objPhysMem In colItems
+        For Each objItem In colItems
 
-            strResults &= CStr(iRowCounter) & ".  " & Trim(objPhysMem.Name) & "   Version: " & Trim(objPhysMem.Version) & vbCrLf
-            iRowCounter = CLng(iRowCounter + 1)
+            strResults &= iRowCounter & ".  " & Trim(objItem.Name) & "   Version: " & Trim(objItem.Version) & vbCrLf
+            iRowCounter = iRowCounter + 1
         Next
 
 
-        ProductInfo = CStr(strResults)
+        ProductInfo = strResults
         colItems = Nothing
-        objPhysMem = Nothing
+        objItem = Nothing
         objWMIService = Nothing
         objLocalWbemLocator = Nothing
         objScope = Nothing
@@ -1433,8 +1416,8 @@ Public Class AllGridUserRpt
 
         On Error Resume Next
 
-        Dim objPhysMem As Object
-        Dim objWMIService As ManagementObjectSearcher
+        Dim objItem As Object
+        Dim objSearcher As ManagementObjectSearcher
         Dim Query As ObjectQuery
         Dim objScope As ManagementScope
         Dim strComputer As String
@@ -1456,40 +1439,40 @@ Public Class AllGridUserRpt
         objScope.Connect()
 
         Query = New ObjectQuery("Select  *  from  Win32_Processor")
-        objWMIService = New ManagementObjectSearcher(objScope, Query)
+        objSearcher = New ManagementObjectSearcher(objScope, Query)
 
-        For Each objPhysMem In objWMIService.Get
+        For Each objItem In objSearcher.Get
             strResults &= vbCrLf & "------------   Processor Detail  ------------ " & vbCrLf
-            strResults &= "Address  Width =        " & Trim(objPhysMem("AddressWidth").ToString) & vbCrLf
-            strResults &= "Architecture =          " & Trim(objPhysMem("Architecture").ToString) & vbCrLf
-            strResults &= "Availability =          " & Trim(objPhysMem("Availability").ToString) & vbCrLf
-            strResults &= "CPU  Status =           " & Trim(objPhysMem("CpuStatus").ToString) & vbCrLf
-            strResults &= "Current  Clock  Speed = " & Trim(objPhysMem("CurrentClockSpeed").ToString) & vbCrLf
-            strResults &= "Data  Width =           " & Trim(objPhysMem("DataWidth").ToString) & vbCrLf
-            strResults &= "Description =           " & Trim(objPhysMem("Description").ToString) & vbCrLf
-            strResults &= "Device  ID =            " & Trim(objPhysMem("DeviceID").ToString) & vbCrLf
-            strResults &= "Ext  Clock =            " & Trim(objPhysMem("ExtClock").ToString) & vbCrLf
-            strResults &= "Family =                " & Trim(objPhysMem("Family").ToString) & vbCrLf
-            strResults &= "L2  Cache  Size =       " & Trim(objPhysMem("L2CacheSize").ToString) & vbCrLf
-            strResults &= "L2  Cache  Speed =      " & Trim(objPhysMem("L2CacheSpeed").ToString) & vbCrLf
-            strResults &= "Level =                 " & Trim(objPhysMem("Level").ToString) & vbCrLf
-            strResults &= "Load  Percentage =      " & Trim(objPhysMem("LoadPercentage").ToString) & vbCrLf
-            strResults &= "Manufacturer =          " & Trim(objPhysMem("Manufacturer").ToString) & vbCrLf
-            strResults &= "Maximum  Clock  Speed = " & Trim(objPhysMem("MaxClockSpeed").ToString) & vbCrLf
-            strResults &= "Name =                  " & Trim(objPhysMem("Name").ToString) & vbCrLf
-            strResults &= "Processor  Id =         " & Trim(objPhysMem("ProcessorId").ToString) & vbCrLf
-            strResults &= "Processor  Type =       " & Trim(objPhysMem("ProcessorType").ToString) & vbCrLf
-            strResults &= "Revision =              " & Trim(objPhysMem("Revision").ToString) & vbCrLf
-            strResults &= "Role =                  " & Trim(objPhysMem("Role").ToString) & vbCrLf
-            strResults &= "Socket  Designation =   " & Trim(objPhysMem("SocketDesignation").ToString) & vbCrLf
-            strResults &= "Status  Information =   " & Trim(objPhysMem("StatusInfo").ToString) & vbCrLf
-            strResults &= "Stepping =              " & Trim(objPhysMem("Stepping").ToString) & vbCrLf
-            strResults &= "Upgrade  Method =       " & Trim(objPhysMem("UpgradeMethod").ToString) & vbCrLf
-            strResults &= "Version =               " & Trim(objPhysMem("Version").ToString) & vbCrLf
+            strResults &= "Address  Width =        " & Trim(objItem("AddressWidth").ToString) & vbCrLf
+            strResults &= "Architecture =          " & Trim(objItem("Architecture").ToString) & vbCrLf
+            strResults &= "Availability =          " & Trim(objItem("Availability").ToString) & vbCrLf
+            strResults &= "CPU  Status =           " & Trim(objItem("CpuStatus").ToString) & vbCrLf
+            strResults &= "Current  Clock  Speed = " & Trim(objItem("CurrentClockSpeed").ToString) & vbCrLf
+            strResults &= "Data  Width =           " & Trim(objItem("DataWidth").ToString) & vbCrLf
+            strResults &= "Description =           " & Trim(objItem("Description").ToString) & vbCrLf
+            strResults &= "Device  ID =            " & Trim(objItem("DeviceID").ToString) & vbCrLf
+            strResults &= "Ext  Clock =            " & Trim(objItem("ExtClock").ToString) & vbCrLf
+            strResults &= "Family =                " & Trim(objItem("Family").ToString) & vbCrLf
+            strResults &= "L2  Cache  Size =       " & Trim(objItem("L2CacheSize").ToString) & vbCrLf
+            strResults &= "L2  Cache  Speed =      " & Trim(objItem("L2CacheSpeed").ToString) & vbCrLf
+            strResults &= "Level =                 " & Trim(objItem("Level").ToString) & vbCrLf
+            strResults &= "Load  Percentage =      " & Trim(objItem("LoadPercentage").ToString) & vbCrLf
+            strResults &= "Manufacturer =          " & Trim(objItem("Manufacturer").ToString) & vbCrLf
+            strResults &= "Maximum  Clock  Speed = " & Trim(objItem("MaxClockSpeed").ToString) & vbCrLf
+            strResults &= "Name =                  " & Trim(objItem("Name").ToString) & vbCrLf
+            strResults &= "Processor  Id =         " & Trim(objItem("ProcessorId").ToString) & vbCrLf
+            strResults &= "Processor  Type =       " & Trim(objItem("ProcessorType").ToString) & vbCrLf
+            strResults &= "Revision =              " & Trim(objItem("Revision").ToString) & vbCrLf
+            strResults &= "Role =                  " & Trim(objItem("Role").ToString) & vbCrLf
+            strResults &= "Socket  Designation =   " & Trim(objItem("SocketDesignation").ToString) & vbCrLf
+            strResults &= "Status  Information =   " & Trim(objItem("StatusInfo").ToString) & vbCrLf
+            strResults &= "Stepping =              " & Trim(objItem("Stepping").ToString) & vbCrLf
+            strResults &= "Upgrade  Method =       " & Trim(objItem("UpgradeMethod").ToString) & vbCrLf
+            strResults &= "Version =               " & Trim(objItem("Version").ToString) & vbCrLf
         Next
-        ProcessorInfo = CStr(strResults)
-        objWMIService = Nothing
-        objPhysMem = Nothing
+        ProcessorInfo = strResults
+        objSearcher = Nothing
+        objItem = Nothing
         oconn = Nothing
         objScope = Nothing
 
@@ -1564,7 +1547,7 @@ Public Class AllGridUserRpt
 
         Next
 
-        GetBio = CStr(sResults)
+        GetBio = sResults
         objItem = Nothing
         objService = Nothing
         objSearcher = Nothing
@@ -1578,9 +1561,9 @@ Public Class AllGridUserRpt
 
 
         Dim colItems As Object
-        Dim objWMIService As Object
+        Dim objLocalWbemLocator As Object
         Dim objItem As Object
-        Dim objPhysMem As Object
+        Dim objWMIService As Object
         Dim colItems1 As Object
         Dim strComputer As String
         Dim sQuery As String
@@ -1593,20 +1576,20 @@ Public Class AllGridUserRpt
 
         strComputer = msiStrComputer
 
-        objWMIService = CreateObject("WbemScripting.SWbemLocator")
+        objLocalWbemLocator = CreateObject("WbemScripting.SWbemLocator")
 
         'Setup the connection
-        objWMIService.Security_.ImpersonationLevel = 3
+        objLocalWbemLocator.Security_.ImpersonationLevel = 3
 
         sQuery = "SELECT * FROM Win32_LogicalDisk"
 
         If msiUsedLocalAcct = False Then
-            objPhysMem = objWMIService.ConnectServer(strComputer, "root\cimv2", msiStrU, msiStrP)
+            objWMIService = objLocalWbemLocator.ConnectServer(strComputer, "root\cimv2", msiStrU, msiStrP)
         Else
-            objPhysMem = objWMIService.ConnectServer(strComputer, "root\cimv2")
+            objWMIService = objLocalWbemLocator.ConnectServer(strComputer, "root\cimv2")
         End If
 
-        colItems = objPhysMem.ExecQuery(sQuery)
+        colItems = objWMIService.ExecQuery(sQuery)
 
         sResults &= "--------------------- Disk Drives ----------------------" & vbCrLf
 
@@ -1770,11 +1753,11 @@ Public Class AllGridUserRpt
 
         Next
 
-        diskdrive = CStr(sResults)
+        diskdrive = sResults
 
         colItems = Nothing
         objItem = Nothing
-        objPhysMem = Nothing
+        objWMIService = Nothing
     End Function
    
 End Class
