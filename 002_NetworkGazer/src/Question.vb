@@ -83,26 +83,20 @@ Public Class Question
 	End Sub
 	'********************************************************************************************
 
-	Private Function getProfileRoot(ByVal a As String, ByVal b As String, ByVal c As String) As String
+	Private Function getProfileRoot(ByVal computer As String, ByVal user As String, ByVal password As String) As String
 		On Error Resume Next
 		Dim x As String = ""
-		Dim xtempa, xtempb, xtempc As Object
 		Dim xkey, f As String
 		Dim profileArray() As Object
 		Dim l, objLocator, valA, valB, valC, objWMIService, objReg As Object
-		' Arguments arrive as (computer, user, password); the swapped locals put the user before
-		' the password again, which is the order ConnectServer takes.
-		xtempa = a
-		xtempb = c
-		xtempc = b
 		f = ""
 
 		objLocator = CreateObject("WbemScripting.SWbemLocator")
 
 		If Not UsedLocalAcct Then
-			objWMIService = objLocator.ConnectServer(xtempa, "root\default", xtempc, xtempb)
+			objWMIService = objLocator.ConnectServer(computer, "root\default", user, password)
 		Else
-			objWMIService = objLocator.ConnectServer(xtempa, "root\default")
+			objWMIService = objLocator.ConnectServer(computer, "root\default")
 			' Impersonation level 3 lets the connection act with the current user's credentials.
 			objWMIService.Security_.ImpersonationLevel = 3
 		End If
