@@ -161,7 +161,7 @@ Public Class AllGridFullRpt
     ''' <summary>
     ''' Stops running report threads so they do not keep working after the form closes.
     ''' </summary>
-    Private Sub FullRpt_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub AllGridFullRpt_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         KillOpenThreads()
     End Sub
     Private Sub cbBios_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbBios.CheckedChanged

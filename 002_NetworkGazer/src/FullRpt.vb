@@ -73,17 +73,17 @@ Partial Public Class FullRpt
     ''' </summary>
     Public Sub KillOpenThreads()
         If IsNothing(colThreadHandlerRpt) = False Then
-            Dim xIdxh As Rpt
-            For Each xIdxh In colThreadHandlerRpt
-                xIdxh.iprocessed = False
+            Dim rptHandler As Rpt
+            For Each rptHandler In colThreadHandlerRpt
+                rptHandler.iprocessed = False
             Next
         End If
         If IsNothing(colRptThreads) = False Then
-            Dim xIdxt As Thread
-            For Each xIdxt In colRptThreads
-                If xIdxt.IsAlive Then
+            Dim t As Thread
+            For Each t In colRptThreads
+                If t.IsAlive Then
                     Try
-                        xIdxt.Abort()
+                        t.Abort()
                     Catch exc As Exception
                     End Try
                 End If
@@ -97,17 +97,17 @@ Partial Public Class FullRpt
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         If IsNothing(colThreadHandlerRpt) = False Then
-            Dim xIdxh As Rpt
+            Dim rptHandler As Rpt
             Dim bRemove As Boolean = False
-            For Each xIdxh In colThreadHandlerRpt
-                StatusBar1.Text = xIdxh.iWorkingON
-                If xIdxh.iprocessed = True Then
+            For Each rptHandler In colThreadHandlerRpt
+                StatusBar1.Text = rptHandler.iWorkingON
+                If rptHandler.iprocessed = True Then
                     If bRemove = False Then
                         Try
                             Dim tempTxtScreen As New Data
                             tempTxtScreen.Text = "Full Report"
 
-                            tempTxtScreen.TextBox1.Text = "Computer Id: " & ComputerId & "" & vbTab & vbTab & "User Id: " & UserId & "" & vbCrLf & "IP Address: " & IPAddress & "" & vbTab & vbTab & "MAC Address: " & MACAddress & "" & vbCrLf & "" & xIdxh.iReturnRpt & ""
+                            tempTxtScreen.TextBox1.Text = "Computer Id: " & ComputerId & "" & vbTab & vbTab & "User Id: " & UserId & "" & vbCrLf & "IP Address: " & IPAddress & "" & vbTab & vbTab & "MAC Address: " & MACAddress & "" & vbCrLf & "" & rptHandler.iReturnRpt & ""
                             tempTxtScreen.TabIndex = 1
                             ' The timer must stop before ShowDialog. Its ticks still fire while
                             ' the modal dialog runs, and they would open the same report again.
@@ -127,7 +127,7 @@ Partial Public Class FullRpt
                     End If
                 End If
             Next
-            xIdxh = Nothing
+            rptHandler = Nothing
         End If
     End Sub
     Private Sub FullRpt_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
