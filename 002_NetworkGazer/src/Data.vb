@@ -151,8 +151,8 @@ Public Class Data
             saveFileDialog1.FileName = Replace(DateTime.Today.ToShortDateString, "/", "_") & ".txt"
             If saveFileDialog1.ShowDialog() = DialogResult.OK Then
                 ' FileMode.Create truncates an existing file.
-                Dim MemoryStream As New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                Dim swFile As New System.IO.StreamWriter(MemoryStream)
+                Dim fileStream As New System.IO.FileStream(saveFileDialog1.FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                Dim swFile As New System.IO.StreamWriter(fileStream)
                 swFile.Flush()
                 swFile.BaseStream.Seek(0, System.IO.SeekOrigin.Begin)
                 swFile.Write(TextBox1.Text)
