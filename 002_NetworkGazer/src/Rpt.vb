@@ -358,7 +358,7 @@ Public Class Rpt
       Dim tempName As String
       Dim ProductCount As Long
       Dim objShell
-      Dim m_sKeyPath As String
+      Dim sKeyPath As String
       Dim objReg
       Dim objWMIService2
       Dim objLocator
@@ -388,8 +388,8 @@ Public Class Rpt
 
       objReg = objWMIService2.Get("StdRegProv")
 
-      m_sKeyPath = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\"
-      objReg.EnumKey(HKLM, m_sKeyPath, arSubKeys)
+      sKeyPath = "SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall\"
+      objReg.EnumKey(HKLM, sKeyPath, arSubKeys)
       ProductCount = 1
       data = ""
       data = data & vbCrLf & "------------ Other Installed Products ------------ " & vbCrLf
@@ -398,7 +398,7 @@ Public Class Rpt
       For Each oSubKey In arSubKeys
          vValue1 = ""
          tempVersion = ""
-         objReg.EnumValues(HKLM, m_sKeyPath & oSubKey, arValueNames)
+         objReg.EnumValues(HKLM, sKeyPath & oSubKey, arValueNames)
          ' A subkey whose values cannot be enumerated is skipped, leaving vValue1 empty.
          If Not IsNothing(arValueNames) Then
             For Each v In arValueNames
@@ -407,13 +407,13 @@ Public Class Rpt
                If v = "DisplayName" Then
                   vValue = ""
                   sVersion = ""
-                  objReg.GetStringValue(HKLM, m_sKeyPath & oSubKey, "DisplayName", vValue1)
+                  objReg.GetStringValue(HKLM, sKeyPath & oSubKey, "DisplayName", vValue1)
                End If
                ' sVersion is reset around each value name so a version read for one name is never
                ' taken for another. tempVersion keeps the accepted one for this subkey.
                sVersion = ""
                If v = "DisplayVersion" Then
-                  objReg.GetStringValue(HKLM, m_sKeyPath & oSubKey, "DisplayVersion", sVersion)
+                  objReg.GetStringValue(HKLM, sKeyPath & oSubKey, "DisplayVersion", sVersion)
                   If Not (Strcomp(Trim(sVersion), "") = 0) And Not IsDBNull(sVersion) Then
                      tempVersion = sVersion
                   End If
