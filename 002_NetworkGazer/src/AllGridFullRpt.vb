@@ -62,33 +62,33 @@ Public Class AllGridFullRpt
         Me.Cursor = Cursors.WaitCursor
         Button1.Enabled = False
         StatusBar1.Text = "Processing Request..."
-        Dim irUser As New AllGridUserRpt(1)
+        Dim rpts As New AllGridUserRpt(1)
         colRptThreads = New Collection
         colThreadHandlerRpt = New Collection
-        Dim RRt As New ThreadStart(AddressOf irUser.RunEven)
-        irUser.iStrP = msiStrP
-        irUser.iStrU = msiStrU
-        irUser.UserListGrid = UserListGrid
-        irUser.TotalRows = TotalRows
-        irUser.iUsedLocalAcct = msiUsedLocalAcct
-        irUser.iBios = cbBios.Checked
-        irUser.iLoginProfile = cbLogin.Checked
-        irUser.iOperatingSystem = cbOS.Checked
-        irUser.iProcessorInfo = cbProcessor.Checked
-        irUser.iShares = cbShares.Checked
-        irUser.iNetworkAdapter = cbAdapt.Checked
-        irUser.iInstalledProducts = cbProducts.Checked
-        irUser.iDiskDrive = cbDiskDr.Checked
+        Dim runReport As New ThreadStart(AddressOf rpts.RunEven)
+        rpts.iStrP = msiStrP
+        rpts.iStrU = msiStrU
+        rpts.UserListGrid = UserListGrid
+        rpts.TotalRows = TotalRows
+        rpts.iUsedLocalAcct = msiUsedLocalAcct
+        rpts.iBios = cbBios.Checked
+        rpts.iLoginProfile = cbLogin.Checked
+        rpts.iOperatingSystem = cbOS.Checked
+        rpts.iProcessorInfo = cbProcessor.Checked
+        rpts.iShares = cbShares.Checked
+        rpts.iNetworkAdapter = cbAdapt.Checked
+        rpts.iInstalledProducts = cbProducts.Checked
+        rpts.iDiskDrive = cbDiskDr.Checked
         ' Timer1_Tick opens the viewer only once this flag turns True, so it must be False
         ' before the thread starts.
-        irUser.iprocessed = False
-        Dim t1 As New Thread(RRt)
+        rpts.iprocessed = False
+        Dim t1 As New Thread(runReport)
         t1.Start()
         t1.Name = Me.Name & "_Thread_" & t1.GetHashCode.ToString
         ' The thread and its handler are stored under the same key, built from the form name
         ' and the thread's hash, so the two collections stay paired.
         colRptThreads.Add(t1, Me.Name & "_Thread_" & t1.GetHashCode.ToString)
-        colThreadHandlerRpt.Add(irUser, Me.Name & "_Thread_" & t1.GetHashCode.ToString)
+        colThreadHandlerRpt.Add(rpts, Me.Name & "_Thread_" & t1.GetHashCode.ToString)
         Button1.Enabled = False
         Button3.Enabled = True
         Timer1.Enabled = True
