@@ -1304,7 +1304,8 @@ Public Class AllGridUserRpt
 
         For Each sKey In keys
             sResult = ""
-            ' sDisplayVersion carries the version across the values of one key and is cleared for each key.
+            ' sDisplayVersion carries the version across the values of one key and is cleared for
+            ' each key.
             sDisplayVersion = ""
             regProv.EnumValues(&H80000002, subkey & sKey, DNames)
             ' EnumValues leaves DNames as Nothing for a key with no values.
