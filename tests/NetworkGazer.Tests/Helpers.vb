@@ -17,16 +17,17 @@ Module Helpers
     End Sub
 
     ''' <summary>
-    ''' Once a visible form of type T (with that title, when one is given) opens, also from another
-    ''' thread, act runs on it; the timer ticks inside the modal loop of the call that shows it. Stop
-    ''' the returned timer where the form may not come.
+    ''' Once a visible form of type T (with that title, and ready, when they are given) opens, also
+    ''' from another thread, act runs on it; the timer ticks inside the modal loop of the call that
+    ''' shows it. Stop the returned timer where the form may not come.
     ''' </summary>
-    Function WhenShown(Of T As Form)(ByVal act As Action(Of T), Optional ByVal title As String = Nothing) As Timer
+    Function WhenShown(Of T As Form)(ByVal act As Action(Of T), Optional ByVal title As String = Nothing, Optional ByVal ready As Func(Of T, Boolean) = Nothing) As Timer
         Dim timer As New Timer
         timer.Interval = 200
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms
-                                       If TypeOf f Is T AndAlso f.Visible AndAlso (title Is Nothing OrElse f.Text = title) Then
+                                       If TypeOf f Is T AndAlso f.Visible AndAlso (title Is Nothing OrElse f.Text = title) AndAlso _
+                                          (ready Is Nothing OrElse ready(CType(f, T))) Then
                                            timer.Stop()
                                            act(CType(f, T))
                                            Exit For

@@ -8,14 +8,18 @@ Public Class ProfileTests
         Return ProfileList & "\" & sid & "]" & vbLf & "RefCount=" & refCount & vbLf & "Flags=0" & vbLf & "ProfileImagePath=" & path & vbLf
     End Function
 
-    ''' <summary>Opens Question on the computer as the main window does; listed gets the choices shown.</summary>
+    ''' <summary>
+    ''' Opens Question on the computer as the main window does; listed gets the choices shown. Only a
+    ''' Question that lists choices ("None" and at least two profiles) is answered: under Mono one that
+    ''' closes itself in Load is still shown for a moment.
+    ''' </summary>
     Private Shared Function Choose(ByVal profiles As String, ByRef listed As String) As String
         UseWmi("127.0.0.9", ProfileList & "]" & vbLf & profiles)
         Dim shownList As String = Nothing
         Dim answer As Timer = WhenShown(Of Question)(Sub(q)
                                    shownList = String.Join("|", q.ListBox1.Items.Cast(Of Object))
                                    q.ListBox1.SelectedIndex = 2
-                               End Sub)
+                               End Sub, ready:=Function(q) q.ListBox1.Items.Count > 2)
         Dim frm As New Question
         frm.iCompID = "127.0.0.9"
         frm.iChoosen = "history"
